@@ -1,0 +1,78 @@
+Imports System.IO
+Public Class frmCompERI
+    Dim mFolder As String = "C:\ERI-Dateien"
+    Dim mFolderZiel As String = "C:\ArchivLANRERIA"
+
+    Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub cmdDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDir.Click
+        ' Cancelling the dialog clears the path instead of keeping the previous or default one.
+        If FolderDia.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            mFolder = FolderDia.SelectedPath
+        Else
+            mFolder = ""
+        End If
+        Me.txtFolder.Text = mFolder
+    End Sub
+
+    Private Sub cmdDirZiel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDirZiel.Click
+        If FolderDia.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            mFolderZiel = FolderDia.SelectedPath
+        Else
+            mFolderZiel = ""
+        End If
+        Me.txtFolderZiel.Text = mFolderZiel
+    End Sub
+
+    Private Sub cmdStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStart.Click
+    End Sub
+
+
+    Public Function GetDirStreckeFromDir(ByVal Verzeichnis As String) As SortedList
+        Dim ListeDirs As New SortedList
+        Dim ext As DirectoryInfo = New DirectoryInfo(Verzeichnis)
+        Dim SubDir As System.IO.FileSystemInfo
+        ' Read outside the Try, so a missing or inaccessible folder throws to the caller.
+        Dim files As System.IO.FileSystemInfo() = ext.GetFileSystemInfos()
+
+        Try
+            For Each SubDir In files
+                If (SubDir.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
+                    If SubDir.Name.Length >= 2 Then
+                        ' Keyed by the first two characters; a repeated prefix makes Add throw,
+                        ' ending the scan with the entries added so far.
+                        ListeDirs.Add(SubDir.Name.Substring(0, 2), SubDir.Name)
+                    End If
+                End If
+            Next
+        Catch
+        End Try
+
+        ' Callers get Nothing, not an empty list, when no folder qualifies.
+        If ListeDirs.Count = 0 Then ListeDirs = Nothing
+        Return ListeDirs
+    End Function
+    Public Function GetFilenamesFromDir(ByVal Verzeichnis As String, ByVal Suffix As String) As SortedList
+        Dim ListeFiles As New SortedList
+        Dim ext As DirectoryInfo = New DirectoryInfo(Verzeichnis)
+        Dim Fil As System.IO.FileSystemInfo
+        Dim files As System.IO.FileSystemInfo() = ext.GetFileSystemInfos()
+
+        For Each Fil In files
+            If (Fil.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
+            Else
+                ' Extension includes the dot and compares case-sensitively, so Suffix ".eri"
+                ' misses "a.ERI".
+                If Fil.Extension = Suffix Then
+                    ListeFiles.Add(Fil.Name, Fil.Name)
+                End If
+            End If
+        Next
+
+        If ListeFiles.Count = 0 Then ListeFiles = Nothing
+        Return ListeFiles
+    End Function
+
+End Class
