@@ -1,0 +1,1 @@
+void kalvers(char *v, int n) {}
