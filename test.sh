@@ -8,7 +8,7 @@ dotnet build -v q -nologo -clp:ErrorsOnly tests/LANRERIA.Tests/LANRERIA.Tests.vb
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 export LANG=de_DE.UTF-8 MONO_IOMAP=all
 cmd=(mono "$runner" tests/LANRERIA.Tests/bin/Debug/LANRERIA.Tests.dll -parallel none -noappdomain -xml TestResults/results.xml "$@")
-mkdir -p TestResults
+mkdir -p TestResults && rm -f TestResults/results.xml
 set +e
 if [ -z "$DISPLAY" ]; then xvfb-run -a -s "-screen 0 1280x1024x24" "${cmd[@]}"; else "${cmd[@]}"; fi
 python3 - <<'PY'

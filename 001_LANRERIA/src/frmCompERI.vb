@@ -27,7 +27,54 @@ Public Class frmCompERI
     End Sub
 
     Private Sub cmdStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStart.Click
+        ShowErrCol2(VergleicheERI(mFolder, mFolderZiel))
     End Sub
+
+    ''' <summary>
+    ''' Looks for each not anonymised ERI file of Quelle in the archive: under the archive's
+    ''' sub-folder of its calibration line (first two characters), by the name that
+    ''' CreateAnonymusFilename gives after MakeAnonym. One line per file.
+    ''' </summary>
+    Public Function VergleicheERI(ByVal Quelle As String, ByVal Archiv As String) As clsErrCol
+        Dim Ergebnis As New clsErrCol
+        Dim Dateien As SortedList
+        Dim Strecken As SortedList
+        Dim Prj As clsLANRERIAProjekt
+        Dim Name As String
+        Dim NameArchiv As String
+
+        Ergebnis.Name = "Vergleich der ERI-Dateien in " & Quelle & " mit dem Archiv " & Archiv
+        If Not Directory.Exists(Quelle) Or Not Directory.Exists(Archiv) Then
+            Ergebnis.AddString("Quellordner oder Archivordner nicht gefunden")
+            Return Ergebnis
+        End If
+        Dateien = GetFilenamesFromDir(Quelle, SUFFIX_DAT)
+        If Dateien Is Nothing Then
+            Ergebnis.AddString("Keine ERI-Dateien im Quellordner")
+            Return Ergebnis
+        End If
+        Strecken = GetDirStreckeFromDir(Archiv)
+        For Each Name In Dateien.Keys
+            Prj = New clsLANRERIAProjekt
+            Prj.OptPrg = gOptPrg
+            Try
+                Prj.OpenProjekt(Path.Combine(Quelle, Name))
+                If Prj.IsAnonym Then Continue For
+                Prj.MakeAnonym()
+                NameArchiv = Prj.CreateAnonymusFilename()
+            Catch
+                Ergebnis.AddString(Name & ": nicht lesbar")
+                Continue For
+            End Try
+            If Strecken IsNot Nothing AndAlso Strecken.ContainsKey(NameArchiv.Substring(0, 2)) AndAlso
+               File.Exists(Path.Combine(Archiv, Strecken(NameArchiv.Substring(0, 2)), NameArchiv)) Then
+                Ergebnis.AddString(Name & ": im Archiv vorhanden als " & NameArchiv)
+            Else
+                Ergebnis.AddString(Name & ": nicht im Archiv")
+            End If
+        Next
+        Return Ergebnis
+    End Function
 
 
     Public Function GetDirStreckeFromDir(ByVal Verzeichnis As String) As SortedList

@@ -51,6 +51,10 @@ Partial Class frmLANRERIA
     Friend WithEvents MenChoosePrj As System.Windows.Forms.MenuItem
     Friend WithEvents MenVersion As System.Windows.Forms.MenuItem
     Friend WithEvents MenDeleteRecentFiles As System.Windows.Forms.MenuItem
+    Friend WithEvents MenAuswertung As System.Windows.Forms.MenuItem
+    Friend WithEvents MenProtokoll As System.Windows.Forms.MenuItem
+    Friend WithEvents MenProtokollPDF As System.Windows.Forms.MenuItem
+    Friend WithEvents MenCompERI As System.Windows.Forms.MenuItem
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -71,12 +75,16 @@ Partial Class frmLANRERIA
         Me.MenuItem2 = New System.Windows.Forms.MenuItem()
         Me.MenWork = New System.Windows.Forms.MenuItem()
         Me.MenMessdaten = New System.Windows.Forms.MenuItem()
+        Me.MenAuswertung = New System.Windows.Forms.MenuItem()
+        Me.MenProtokoll = New System.Windows.Forms.MenuItem()
+        Me.MenProtokollPDF = New System.Windows.Forms.MenuItem()
         Me.MenView = New System.Windows.Forms.MenuItem()
         Me.MenViewPrj = New System.Windows.Forms.MenuItem()
         Me.MenExtras = New System.Windows.Forms.MenuItem()
         Me.MenGrundeinstellungen = New System.Windows.Forms.MenuItem()
         Me.MenLinien = New System.Windows.Forms.MenuItem()
         Me.MenDeleteRecentFiles = New System.Windows.Forms.MenuItem()
+        Me.MenCompERI = New System.Windows.Forms.MenuItem()
         Me.MenFrage = New System.Windows.Forms.MenuItem()
         Me.MenPrgInfo = New System.Windows.Forms.MenuItem()
         Me.MenHilfe = New System.Windows.Forms.MenuItem()
@@ -152,13 +160,28 @@ Partial Class frmLANRERIA
         'MenWork
         '
         Me.MenWork.Index = 1
-        Me.MenWork.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenMessdaten})
+        Me.MenWork.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenMessdaten, Me.MenAuswertung, Me.MenProtokoll, Me.MenProtokollPDF})
         Me.MenWork.Text = "Bearbeiten"
         '
         'MenMessdaten
         '
         Me.MenMessdaten.Index = 0
         Me.MenMessdaten.Text = "Messdaten"
+        '
+        'MenAuswertung
+        '
+        Me.MenAuswertung.Index = 1
+        Me.MenAuswertung.Text = "Auswertung"
+        '
+        'MenProtokoll
+        '
+        Me.MenProtokoll.Index = 2
+        Me.MenProtokoll.Text = "Protokoll"
+        '
+        'MenProtokollPDF
+        '
+        Me.MenProtokollPDF.Index = 3
+        Me.MenProtokollPDF.Text = "Protokoll als PDF"
         '
         'MenView
         '
@@ -175,7 +198,7 @@ Partial Class frmLANRERIA
         'MenExtras
         '
         Me.MenExtras.Index = 3
-        Me.MenExtras.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenGrundeinstellungen, Me.MenLinien, Me.MenDeleteRecentFiles})
+        Me.MenExtras.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenGrundeinstellungen, Me.MenLinien, Me.MenDeleteRecentFiles, Me.MenCompERI})
         Me.MenExtras.Text = "Extras"
         '
         'MenGrundeinstellungen
@@ -192,6 +215,11 @@ Partial Class frmLANRERIA
         '
         Me.MenDeleteRecentFiles.Index = 2
         Me.MenDeleteRecentFiles.Text = "Recent File Liste löschen"
+        '
+        'MenCompERI
+        '
+        Me.MenCompERI.Index = 3
+        Me.MenCompERI.Text = "Vergleich von ERI-Dateien"
         '
         'MenFrage
         '

@@ -449,12 +449,13 @@ L0:
     Private Sub PrgAktView()
         Dim mi As MenuItem
 
-        ' The save button and the Bearbeiten menu are hidden first, and the save button is shown
-        ' again only while a project is active.
+        ' The save button and the Bearbeiten menu are hidden first, and both are shown again only
+        ' while a project is active.
         TB.Buttons(TB_SAVE).Visible = False
         MenWork.Visible = False
         If Not gOptPrg.AktPrj Is Nothing Then
             MenView.Visible = True
+            MenWork.Visible = True
             MenPrjClose.Enabled = True
             MenCloseAllPrj.Enabled = True
 
@@ -586,7 +587,7 @@ L0:
         Dim tmpFor As Form
 
         For Each tmpFor In Me.MdiChildren
-            If tmpFor.Text = "Messdaten " & PrjName Then
+            If tmpFor.Text = "Messdaten " & PrjName Or tmpFor.Text = "Korrektionen " & PrjName Then
                 tmpFor.Close()
             End If
         Next
@@ -794,6 +795,88 @@ L0:
 
     Private Sub MenMessdaten_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenMessdaten.Click
         ShowMessdaten(gOptPrg.AktPrj)
+    End Sub
+
+    Private Sub MenAuswertung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenAuswertung.Click
+        On Error GoTo L0
+        Dim errCol As clsErrCol
+        Dim frm As frmViewResultKorr
+        Dim str As String
+
+        ' The edits of the Messdaten window go into the project first, as for Speichern.
+        If Not GetDataFromFormAndCheck2(GetWindowByPrjRef(gOptPrg.AktPrj)) Then Exit Sub
+        errCol = gOptPrg.AktPrj.StarteAuswertung(gOptPrg.Nant)
+        If errCol IsNot Nothing Then
+            errCol.Name = "Meldungen der Auswertung des Verfahrens " & gOptPrg.AktPrj.Name
+            ShowErrCol(errCol)
+        End If
+        ' One Korrektionen window per project; an open one is replaced, so it shows the new values.
+        str = "Korrektionen " & gOptPrg.AktPrj.Name
+        frm = FindMdiFrm(str)
+        If frm IsNot Nothing Then frm.Close()
+        frm = New frmViewResultKorr
+        frm.Text = str
+        frm.Strecken = gOptPrg.AktPrj.Strecken
+        frm.MdiParent = Me
+        frm.Show()
+        Exit Sub
+L0:
+        MsgBox("Verfahren " & gOptPrg.AktPrj.Filename & " kann nicht ausgewertet werden")
+    End Sub
+
+    Private Sub MenProtokoll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenProtokoll.Click
+        ShowProtokoll(frmCtrlCreatePDF.PRINTMODUS_PREVIEW, "")
+    End Sub
+
+    Private Sub MenProtokollPDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenProtokollPDF.Click
+        Dim frmF As New frmFileToFile
+        Dim errCol As clsErrCol
+
+        frmF.BezFileIn = "PostScript-Datei"
+        frmF.BezFileOut = "PDF-Datei"
+        frmF.SuffixFileIn = ".ps"
+        frmF.SuffixFileOut = ".pdf"
+        frmF.FileIn = System.IO.Path.ChangeExtension(gOptPrg.AktPrj.Filename, frmF.SuffixFileIn)
+        frmF.FileOut = System.IO.Path.ChangeExtension(gOptPrg.AktPrj.Filename, frmF.SuffixFileOut)
+        If frmF.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        ' The protocol is printed to the PostScript file, which Ghostscript then turns into PDF.
+        errCol = ShowProtokoll(frmCtrlCreatePDF.PRINTMODUS_PDF, frmF.FileIn)
+        If errCol Is Nothing Then errCol = New clsGhostScript().ConvertFile(frmF.FileIn, frmF.FileOut)
+        If errCol IsNot Nothing Then
+            errCol.Name = "Fehler beim Erstellen der PDF-Datei " & frmF.FileOut
+            ShowErrCol(errCol)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the protocol of the evaluated active project through frmCtrlCreatePDF in the given
+    ''' mode; FilePS is the PostScript file of the PDF mode. Returns the dialog's errors.
+    ''' </summary>
+    Private Function ShowProtokoll(ByVal PrintModus As Integer, ByVal FilePS As String) As clsErrCol
+        Dim frm As New frmCtrlCreatePDF
+        Dim prot As New clsProtokoll
+
+        If gOptPrg.AktPrj.Ausgl Is Nothing Then
+            MsgBox("Verfahren " & gOptPrg.AktPrj.Name & " ist noch nicht ausgewertet")
+            Return Nothing
+        End If
+        gOptPrg.LoadWappen()
+        prot.Projekt = gOptPrg.AktPrj
+        prot.Protmodus = gOptPrg.Protmodus
+        prot.ImgWappenDeck1 = gOptPrg.ImgWappenDeck1
+        prot.ImgWappenDeck2 = gOptPrg.ImgWappenDeck2
+        prot.ImgWappenZert = gOptPrg.ImgWappenZert
+        prot.Filename = FilePS
+        frm.Protokoll = prot
+        frm.PrintProfil = gOptPrg.PrintProfil
+        frm.PrintModus = PrintModus
+        frm.ShowDialog()
+        Return frm.ErrCol
+    End Function
+
+    Private Sub MenCompERI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenCompERI.Click
+        Dim frm As New frmCompERI
+        frm.ShowDialog()
     End Sub
 
 

@@ -19,20 +19,21 @@ Public Module modLANRERIATools
 
     ''' <summary>
     ''' The A aliases take ANSI strings. lpReturnedString must already be nSize characters long, and
-    ''' the return value is the count of characters copied.
+    ''' the return value is the count of characters copied. The other strings are passed as plain
+    ''' ANSI strings, so that Nothing arrives as a null pointer (a null key deletes a section).
     ''' </summary>
     Public Declare Function WritePrivateProfileString Lib "kernel32" Alias _
-            "WritePrivateProfileStringA" (ByVal lpSelectionName As String, _
-                                          ByVal lpKeyName As String, _
-                                          ByVal lpString As String, _
-                                          ByVal lpFileName As String) As Integer
+            "WritePrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpSelectionName As String, _
+                                          <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+                                          <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
+                                          <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
     Public Declare Function GetPrivateProfileString Lib "kernel32" Alias _
-            "GetPrivateProfileStringA" (ByVal lpSectionName As String, _
-                                        ByVal lpKeyName As String, _
-                                        ByVal lpDefault As String, _
+            "GetPrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpSectionName As String, _
+                                        <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+                                        <MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, _
                                         ByVal lpReturnedString As String, _
                                         ByVal nSize As Integer, _
-                                        ByVal lpFileName As String) As Integer
+                                        <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
 
     ''' <summary>

@@ -37,6 +37,12 @@ Public Class clsProtokoll
     Private Const WAPPEN_SA_DECK1_MAXH As Single = 20.0
     Private Const WAPPEN_SA_DECK2_MAXH As Single = 30.0
     Private Const WAPPEN_SA_DECK2_MAXB As Single = 23.076923076923
+    ''' <summary>
+    ''' Millimetres per point. The fonts are sized in world units, which are millimetres on the
+    ''' protocol's pages (see frmCtrlCreatePDF.PrintDoc_PrintPage).
+    ''' </summary>
+    Private Const PT_MM As Single = 25.4F / 72
+
     Private Const WAPPEN_SA_ZERT_MAXH As Int32 = 24
     Private Const WAPPEN_SA_ZERT_MAXB As Int32 = 30
 
@@ -337,14 +343,14 @@ Public Class clsProtokoll
         Dim Geeignet As Boolean
         Dim rPenStrich As Pen
         Dim rFont As Font, rFontDate As Font, rFontFett As Font, rFontKursiv As Font, rFontKurInfo As Font, rFontSmall As Font
-        Dim rFontEichamt As Font = New Font("Arial", 16, FontStyle.Bold)
-        Dim rFontRahmen As Font = New Font("Arial", 9)
-        rFont = New Font("Arial", 10)
-        rFontKursiv = New Font("Arial", 10, FontStyle.Italic)
-        rFontKurInfo = New Font("Arial", 8)
-        rFontFett = New Font("Arial", 10, FontStyle.Bold)
-        rFontSmall = New Font("Arial", 8)
-        rFontDate = New Font("Arial", 12)
+        Dim rFontEichamt As Font = New Font("Arial", 16 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        Dim rFontRahmen As Font = New Font("Arial", 9 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
+        rFont = New Font("Arial", 10 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
+        rFontKursiv = New Font("Arial", 10 * PT_MM, FontStyle.Italic, GraphicsUnit.World)
+        rFontKurInfo = New Font("Arial", 8 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
+        rFontFett = New Font("Arial", 10 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        rFontSmall = New Font("Arial", 8 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
+        rFontDate = New Font("Arial", 12 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
         rPenStrich = New Pen(Color.Black, 0.2)
         Dim rPenDoppelStrich As Pen = New Pen(Color.Black, 0.6)
         Dim rBrush As Brush
@@ -895,7 +901,7 @@ Public Class clsProtokoll
         ' This reads mProtmodus, not the status, because the setter removes this flag from the
         ' status. The red "Testausgabe" mark then appears on every page.
         If CBool(mProtmodus And PROT_KEINEFREIGABE) Then
-            Dim rFont As Font = New Font("Arial", WAPPEN_SA_DECK1_MAXH)
+            Dim rFont As Font = New Font("Arial", WAPPEN_SA_DECK1_MAXH * PT_MM, FontStyle.Regular, GraphicsUnit.World)
             graph.DrawString("Testausgabe", rFont, Brushes.Red, 75, 35)
         End If
         ' The first page (index 0) gets no number. Index 1 prints "2", so the numbers match the
@@ -2678,19 +2684,19 @@ ErrorHandler:
     ''' skip them.
     ''' </summary>
     Public Sub New()
-        mFontDeckHead2 = New Font("Arial", 16, FontStyle.Bold)
-        mFontDeckHead0 = New Font("Arial", 12, FontStyle.Bold)
-        mFontDeckHeadSA = New Font("Arial", 9, FontStyle.Bold)
+        mFontDeckHead2 = New Font("Arial", 16 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        mFontDeckHead0 = New Font("Arial", 12 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        mFontDeckHeadSA = New Font("Arial", 9 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
         ' Tables are built by padding with spaces, so their columns line up only in a fixed-width
         ' font such as Courier New.
-        mFont = New Font("Courier New", 9)
-        mFontHead2 = New Font("Courier New", 16, FontStyle.Bold)
-        mFontHead0 = New Font("Courier New", 12, FontStyle.Bold)
-        mFontHead1 = New Font("Courier New", 9, FontStyle.Bold)
-        mFontStrich = New Font("Courier New", 9, FontStyle.Underline)
-        mFontLeg = New Font("Courier New", 8)
-        mFontLegF = New Font("Courier New", 8, FontStyle.Bold)
-        mFontPunkt = New Font("Courier New", 6)
+        mFont = New Font("Courier New", 9 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
+        mFontHead2 = New Font("Courier New", 16 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        mFontHead0 = New Font("Courier New", 12 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        mFontHead1 = New Font("Courier New", 9 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        mFontStrich = New Font("Courier New", 9 * PT_MM, FontStyle.Underline, GraphicsUnit.World)
+        mFontLeg = New Font("Courier New", 8 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
+        mFontLegF = New Font("Courier New", 8 * PT_MM, FontStyle.Bold, GraphicsUnit.World)
+        mFontPunkt = New Font("Courier New", 6 * PT_MM, FontStyle.Regular, GraphicsUnit.World)
         mImgWappenDeck1 = Nothing
         mImgWappenDeck2 = Nothing
         mImgWappenZert = Nothing

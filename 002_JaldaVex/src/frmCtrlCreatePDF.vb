@@ -95,6 +95,9 @@ Public Class frmCtrlCreatePDF
         PrintDia.Document = PrintDoc
         Dim Ergebnis As DialogResult = PrintDia.ShowDialog
         If Ergebnis = DialogResult.OK Then
+            ' Mono's print dialog leaves its own print controller on the document, which would
+            ' send the preview to the printer; the standard one lets the preview draw its pages.
+            PrintDoc.PrintController = New StandardPrintController
             Dim Ergebnis2 As DialogResult = PrintPrevDia.ShowDialog()
             If Ergebnis2 = DialogResult.OK Then
                 PrintDoc.Print()
@@ -133,7 +136,12 @@ Public Class frmCtrlCreatePDF
     Private Sub PrintDoc_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage
         Dim g As Graphics = Nothing
         g = e.Graphics
-        g.PageUnit = GraphicsUnit.Millimeter
+        ' Millimetres as world units. The scale goes into the world transform rather than the page
+        ' unit, because libgdiplus (Mono) leaves text out of the page unit when it draws and
+        ' measures it. The transform is set anew, as the preview may hand over the same Graphics
+        ' for every page.
+        g.PageUnit = GraphicsUnit.Pixel
+        g.Transform = New Drawing2D.Matrix(g.DpiX / 25.4F, 0, 0, g.DpiY / 25.4F, 0, 0)
         mProt.WriteProtokoll(g)
         ' One call draws one page in millimetres. A positive AktProtStatus asks for another page.
         If mProt.AktProtStatus > 0 Then

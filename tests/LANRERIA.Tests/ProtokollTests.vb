@@ -1,0 +1,36 @@
+''' <summary>
+''' The protocol (clsProtokoll, as frmCtrlCreatePDF prints it) and the PostScript to PDF
+''' conversion (clsGhostScript through Debian's libgs).
+''' </summary>
+Public Class ProtokollTests
+    <Fact>
+    Public Sub EvaluatedProjectPreviewHasEveryPage()
+        Dim opt = Optionen()
+        Dim prj As New clsLANRERIAProjekt
+        prj.OptPrg = opt
+        Assert.Null(prj.OpenProjekt(Path.Combine(ExeDir, "data", "Unna.ERI")))
+        Assert.Null(prj.StarteAuswertung(opt.Nant))
+        Dim prot As New clsProtokoll
+        prot.Projekt = prj
+        prot.Protmodus = opt.Protmodus
+        Assert.Null(opt.LoadWappen())
+        prot.ImgWappenDeck1 = opt.ImgWappenDeck1
+        prot.ImgWappenZert = opt.ImgWappenZert
+        Dim frm As New frmCtrlCreatePDF
+        frm.Protokoll = prot
+        Dim vorschau As New Drawing.Printing.PreviewPrintController
+        frm.PrintDoc.PrintController = vorschau
+        frm.PrintDoc.Print()
+        Assert.Equal(0, prot.AktProtStatus)
+        Assert.InRange(vorschau.GetPreviewPageInfo().Length, 8, 12)
+    End Sub
+
+    <Fact>
+    Public Sub GhostScriptConvertsPostScriptToPdf()
+        Dim ps = TempDatei("seite.ps")
+        File.WriteAllText(ps, "%!PS" & vbLf & "/Helvetica findfont 20 scalefont setfont 72 720 moveto (LANRERIA) show showpage" & vbLf)
+        Dim pdf = Path.ChangeExtension(ps, ".pdf")
+        Assert.Null(New clsGhostScript().ConvertFile(ps, pdf))
+        Assert.StartsWith("%PDF", File.ReadAllText(pdf))
+    End Sub
+End Class
