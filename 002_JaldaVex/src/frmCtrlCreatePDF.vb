@@ -138,10 +138,16 @@ Public Class frmCtrlCreatePDF
         g = e.Graphics
         ' Millimetres as world units. The scale goes into the world transform rather than the page
         ' unit, because libgdiplus (Mono) leaves text out of the page unit when it draws and
-        ' measures it. The transform is set anew, as the preview may hand over the same Graphics
-        ' for every page.
-        g.PageUnit = GraphicsUnit.Pixel
-        g.Transform = New Drawing2D.Matrix(g.DpiX / 25.4F, 0, 0, g.DpiY / 25.4F, 0, 0)
+        ' measures it: text is placed in pixels on the preview's pages and in points on the
+        ' printer's, so the page unit is chosen to match. The transform is set anew, as the
+        ' preview may hand over the same Graphics for every page.
+        If PrintDoc.PrintController.IsPreview Then
+            g.PageUnit = GraphicsUnit.Pixel
+            g.Transform = New Drawing2D.Matrix(g.DpiX / 25.4F, 0, 0, g.DpiY / 25.4F, 0, 0)
+        Else
+            g.PageUnit = GraphicsUnit.Point
+            g.Transform = New Drawing2D.Matrix(72 / 25.4F, 0, 0, 72 / 25.4F, 0, 0)
+        End If
         mProt.WriteProtokoll(g)
         ' One call draws one page in millimetres. A positive AktProtStatus asks for another page.
         If mProt.AktProtStatus > 0 Then

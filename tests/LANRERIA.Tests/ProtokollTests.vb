@@ -26,11 +26,39 @@ Public Class ProtokollTests
     End Sub
 
     <Fact>
-    Public Sub GhostScriptConvertsPostScriptToPdf()
-        Dim ps = TempDatei("seite.ps")
-        File.WriteAllText(ps, "%!PS" & vbLf & "/Helvetica findfont 20 scalefont setfont 72 720 moveto (LANRERIA) show showpage" & vbLf)
+    Public Sub ProtocolAsPdfThroughPrinterAndGhostScript()
+        Dim ps = TempDatei("Unna.ps")
+        Dim frm = PdfDialog("PDF", ps)
+        frm.ShowDialog()
+        Assert.Null(frm.ErrCol)
+        Assert.StartsWith("%!PS", File.ReadAllText(ps))
         Dim pdf = Path.ChangeExtension(ps, ".pdf")
         Assert.Null(New clsGhostScript().ConvertFile(ps, pdf))
         Assert.StartsWith("%PDF", File.ReadAllText(pdf))
     End Sub
+
+    <Fact>
+    Public Sub UnknownPrinterIsReported()
+        Dim frm = PdfDialog("KeinSolcherDrucker", TempDatei("Unna.ps"))
+        frm.ShowDialog()
+        Assert.NotNull(frm.ErrCol)
+    End Sub
+
+    ''' <summary>frmCtrlCreatePDF in PDF mode for the evaluated sample project.</summary>
+    Private Function PdfDialog(ByVal drucker As String, ByVal ps As String) As frmCtrlCreatePDF
+        Dim opt = Optionen()
+        Dim prj As New clsLANRERIAProjekt
+        prj.OptPrg = opt
+        prj.OpenProjekt(Path.Combine(ExeDir, "data", "Unna.ERI"))
+        prj.StarteAuswertung(opt.Nant)
+        Dim prot As New clsProtokoll
+        prot.Projekt = prj
+        prot.Protmodus = opt.Protmodus
+        prot.Filename = ps
+        Dim frm As New frmCtrlCreatePDF
+        frm.Protokoll = prot
+        frm.PrintProfil = drucker
+        frm.PrintModus = frmCtrlCreatePDF.PRINTMODUS_PDF
+        Return frm
+    End Function
 End Class
