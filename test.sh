@@ -4,7 +4,9 @@
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
 cd "$here"
-dotnet build -v q -nologo -clp:ErrorsOnly tests/LANRERIA.Tests/LANRERIA.Tests.vbproj
+for p in examples/JaldaVexExample/JaldaVexExample.vbproj tests/LANRERIA.Tests/LANRERIA.Tests.vbproj; do
+    dotnet build -v q -nologo -clp:ErrorsOnly "$p"
+done
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 export LANG=de_DE.UTF-8 MONO_IOMAP=all
 cmd=(mono "$runner" tests/LANRERIA.Tests/bin/Debug/LANRERIA.Tests.dll -parallel none -noappdomain -xml TestResults/results.xml "$@")

@@ -132,6 +132,14 @@ static void delete_lines(Ini *ini, int from, int to)
     ini->count -= to - from;
 }
 
+/* Mono hands the strings over in UTF-8; the caller counts characters, not bytes. */
+static int characters(const char *s)
+{
+    int n = 0;
+    for (; *s; s++) n += ((unsigned char)*s & 0xC0) != 0x80;
+    return n;
+}
+
 int GetPrivateProfileStringA(const char *section, const char *key, const char *deflt,
                              char *returned, int size, const char *file)
 {
@@ -144,7 +152,7 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
     if (head >= 0) find_key(&ini, head, key, &value);
     trim(value, strlen(value), returned, size);
     release(&ini);
-    return (int)strlen(returned);
+    return characters(returned);
 }
 
 int WritePrivateProfileStringA(const char *section, const char *key, const char *string,
