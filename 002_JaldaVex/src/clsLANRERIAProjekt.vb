@@ -710,6 +710,7 @@ Public Class clsLANRERIAProjekt
         cnt = GetPrivateProfileString(strKeyMessung, "Version", dummy, cfgString, MAX_PATH, Pfad)
         If cnt = 0 Then
             OpenProjekt.AddString("Versionskennung nicht in Verfahrensdatei gefunden")
+            OpenProjekt.ErrCode = clsErrCol.ERRCOL_ERROR
             GoTo exitproc
         End If
 
@@ -721,6 +722,7 @@ Public Class clsLANRERIAProjekt
         ' token layout below.
         If strVersion < VERSION_20101027 And strVersion < VERSION_20090825 Then
             OpenProjekt.AddString("Version der Verfahrensdatei veraltet")
+            OpenProjekt.ErrCode = clsErrCol.ERRCOL_ERROR
             GoTo exitproc
         End If
 

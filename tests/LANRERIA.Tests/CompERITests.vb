@@ -7,9 +7,7 @@ Public Class CompERITests
         gOptPrg = Optionen()
         Dim quelle = Path.GetDirectoryName(TempDatei("x"))
         Dim archiv = Path.GetDirectoryName(TempDatei("x"))
-        Dim prj As New clsLANRERIAProjekt
-        prj.OptPrg = gOptPrg
-        prj.OpenProjekt(Path.Combine(ExeDir, "data", "Unna.ERI"))
+        Dim prj = BeispielProjekt(gOptPrg)
         prj.SaveAs(Path.Combine(quelle, "A.ERI"))
         prj.NrInstr = "998877"
         prj.SaveAs(Path.Combine(quelle, "B.ERI"))

@@ -40,9 +40,7 @@ Public Class IniTests
     <Fact>
     Public Sub ProjectSavedAsIsOpenedWithTheSameData()
         Dim opt = Optionen()
-        Dim prj As New clsLANRERIAProjekt
-        prj.OptPrg = opt
-        Assert.Null(prj.OpenProjekt(Path.Combine(ExeDir, "data", "Unna.ERI")))
+        Dim prj = BeispielProjekt(opt)
         Dim ziel = TempDatei("Kopie.ERI")
         Assert.Null(prj.SaveAs(ziel))
 

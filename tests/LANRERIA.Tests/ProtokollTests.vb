@@ -6,9 +6,7 @@ Public Class ProtokollTests
     <Fact>
     Public Sub EvaluatedProjectPreviewHasEveryPage()
         Dim opt = Optionen()
-        Dim prj As New clsLANRERIAProjekt
-        prj.OptPrg = opt
-        Assert.Null(prj.OpenProjekt(Path.Combine(ExeDir, "data", "Unna.ERI")))
+        Dim prj = BeispielProjekt(opt)
         Assert.Null(prj.StarteAuswertung(opt.Nant))
         Dim prot As New clsProtokoll
         prot.Projekt = prj
@@ -47,9 +45,7 @@ Public Class ProtokollTests
     ''' <summary>frmCtrlCreatePDF in PDF mode for the evaluated sample project.</summary>
     Private Function PdfDialog(ByVal drucker As String, ByVal ps As String) As frmCtrlCreatePDF
         Dim opt = Optionen()
-        Dim prj As New clsLANRERIAProjekt
-        prj.OptPrg = opt
-        prj.OpenProjekt(Path.Combine(ExeDir, "data", "Unna.ERI"))
+        Dim prj = BeispielProjekt(opt)
         prj.StarteAuswertung(opt.Nant)
         Dim prot As New clsProtokoll
         prot.Projekt = prj

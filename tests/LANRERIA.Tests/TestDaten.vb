@@ -18,6 +18,14 @@ Module TestDaten
         Return opt
     End Function
 
+    ''' <summary>The sample project (tests/data/Unna.ERI), opened as PrjOpen opens it.</summary>
+    Public Function BeispielProjekt(ByVal opt As clsOptPrg) As clsLANRERIAProjekt
+        Dim prj As New clsLANRERIAProjekt
+        prj.OptPrg = opt
+        Assert.Null(prj.OpenProjekt(Path.Combine(ExeDir, "data", "Unna.ERI")))
+        Return prj
+    End Function
+
     Public Function TempDatei(ByVal name As String) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "lanreria-test-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
