@@ -1,6 +1,6 @@
 #!/bin/bash
 # Starts LANRERIA under Mono (German culture, Windows paths), under Xvfb when there is no display.
-# Build first with ./build.sh.
+# Build first with ./test.sh.
 here=$(cd "$(dirname "$0")" && pwd)
 export LANG=de_DE.UTF-8 MONO_IOMAP=all PATH="$here/stubs:$PATH"
 cmd=(mono "$here/001_LANRERIA/src/bin/Debug/LANRERIA.exe" "$@")

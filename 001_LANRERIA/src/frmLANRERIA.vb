@@ -825,7 +825,8 @@ L0:
     End Sub
 
     Private Sub MenProtokoll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenProtokoll.Click
-        ShowProtokoll(frmCtrlCreatePDF.PRINTMODUS_PREVIEW, "")
+        Dim errCol As clsErrCol = ShowProtokoll(frmCtrlCreatePDF.PRINTMODUS_PREVIEW, "")
+        If errCol IsNot Nothing Then ShowErrCol(errCol)
     End Sub
 
     Private Sub MenProtokollPDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenProtokollPDF.Click
@@ -857,8 +858,9 @@ L0:
         Dim prot As New clsProtokoll
 
         If gOptPrg.AktPrj.Ausgl Is Nothing Then
-            MsgBox("Verfahren " & gOptPrg.AktPrj.Name & " ist noch nicht ausgewertet")
-            Return Nothing
+            ShowProtokoll = New clsErrCol
+            ShowProtokoll.AddString("Verfahren " & gOptPrg.AktPrj.Name & " ist noch nicht ausgewertet")
+            Exit Function
         End If
         gOptPrg.LoadWappen()
         prot.Projekt = gOptPrg.AktPrj
