@@ -560,7 +560,7 @@ Public Class frmEditMessungen
         LANRERIAEvent.Invoke(Me, argProject_changed)
     End Sub
 
-    Private Sub frmEditMessungen_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Friend Sub frmEditMessungen_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         ' Makes this form's project the current one. ImportMessdaten imports into gOptPrg.AktPrj,
         ' so it depends on this having run.
         gOptPrg.AktPrj = mPrj

@@ -533,7 +533,7 @@ L0:
             ' second one being opened.
             frmM = tmpForm
             frmM.Projekt = rPrj
-            frmM.BringToFront()
+            frmM.Activate()
         End If
 
 L0:
@@ -675,17 +675,27 @@ L0:
     End Sub
 
     Public Sub OnLANRERIAEvent(ByVal sender As Object, ByVal e As clsLANRERIAEventArgs)
-        ' The child windows raise event ids: 1 saves as, 2 reopens gOptPrg.FileAktPrj, and 7
-        ' closes the active project.
+        ' The child windows raise event ids: 1 saves as, 2 reopens gOptPrg.FileAktPrj, 6 shows
+        ' the changed active project, and 7 closes the active project.
         Select Case e.Id
             Case 1
                 SavePrjAs_InklEditdaten()
             Case 2
                 PrjOpen(gOptPrg.FileAktPrj)
+            Case 6
+                PrgAktView()
 
             Case 7
                 PrjClose()
         End Select
+    End Sub
+
+    Private Sub frmLANRERIA_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.MdiChildActivate
+        ' Mono raises a Messdaten window's Activated only when it is first shown, so its handler,
+        ' which makes the window's project the active one, also runs here on every activation.
+        If TypeOf ActiveMdiChild Is frmEditMessungen Then
+            CType(ActiveMdiChild, frmEditMessungen).frmEditMessungen_Activated(ActiveMdiChild, e)
+        End If
     End Sub
 
     Private Sub TB_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles TB.ButtonClick

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The main window's jobs through the classes it joins: new project, open, import, checks,
-''' recent files, closing, the Messdaten window.
+''' recent files, closing, the Messdaten window, choosing the active project.
 ''' </summary>
 Public Class JobTests
     <Fact>
@@ -98,6 +98,22 @@ Public Class JobTests
             Assert.Null(frm.GetDaten())
             Assert.Equal(12, prj.Messung.Count)
             frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingAProjectMakesItActiveAndNamesItsFileInTheTitle()
+        gOptPrg = Optionen()
+        Dim datei = Path.Combine(ExeDir, "data", "Unna.ERI")
+        Using frm As New frmLANRERIA
+            frm.Filename = datei
+            frm.Show()
+            frm.MenPrjNeu.PerformClick()
+            Assert.Equal("Verfahren2", gOptPrg.AktPrj.Name)
+            ' Auswählen lists "0 Unna" and "1 Verfahren2".
+            frm.MenChoosePrj.MenuItems(0).PerformClick()
+            Assert.Equal("Unna", gOptPrg.AktPrj.Name)
+            Assert.Equal("LANRERIA -  " & datei, frm.Text)
         End Using
     End Sub
 End Class
