@@ -88,9 +88,9 @@ Public Class frmCompERI
             For Each SubDir In files
                 If (SubDir.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
                     If SubDir.Name.Length >= 2 Then
-                        ' Keyed by the first two characters; a repeated prefix makes Add throw,
-                        ' ending the scan with the entries added so far.
-                        ListeDirs.Add(SubDir.Name.Substring(0, 2), SubDir.Name)
+                        ' Keyed by the first two characters; of folders with a repeated prefix
+                        ' the first one found is kept, and the scan goes on.
+                        If Not ListeDirs.ContainsKey(SubDir.Name.Substring(0, 2)) Then ListeDirs.Add(SubDir.Name.Substring(0, 2), SubDir.Name)
                     End If
                 End If
             Next
@@ -110,9 +110,9 @@ Public Class frmCompERI
         For Each Fil In files
             If (Fil.Attributes And FileAttributes.Directory) = FileAttributes.Directory Then
             Else
-                ' Extension includes the dot and compares case-sensitively, so Suffix ".eri"
-                ' misses "a.ERI".
-                If Fil.Extension = Suffix Then
+                ' Extension includes the dot and compares without regard to case, so Suffix
+                ' ".eri" also finds "a.ERI".
+                If UCase(Fil.Extension) = UCase(Suffix) Then
                     ListeFiles.Add(Fil.Name, Fil.Name)
                 End If
             End If

@@ -351,6 +351,9 @@ Public Class frmEditMessungen
         If mPrj.Auswerter <> txtAuswerter.Text Then
             IsChangedHeader = True
         End If
+        If mPrj.Kommentar <> txtKommentar.Text Then
+            IsChangedHeader = True
+        End If
         Dim datum As Date
         Dim strDat As String
         ' Only the date part is compared, both sides as short date strings. An unparsable stored
@@ -746,7 +749,7 @@ Public Class frmEditMessungen
 
     Private Sub chkReduz_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkReduz.CheckedChanged
         If Not mFirst Then
-            SetDHoehen(Not chkReduz.Checked)
+            MarkerTDHoehen()
         End If
     End Sub
 

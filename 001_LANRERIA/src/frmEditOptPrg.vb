@@ -106,9 +106,10 @@ Public Class frmEditOptPrg
         ' Implement geaendert 26.4.05
 
         Dim i As Integer
+        ' Only a stored count of 3, 4, 5 or 6 matches an item; any other value shows the last
+        ' item, the default 6, so OK always has a count to save.
+        cbAnzMess.SelectedIndex = cbAnzMess.Items.Count - 1
         For i = 0 To cbAnzMess.Items.Count - 1
-            ' Only a stored count of 3, 4, 5 or 6 matches an item; any other value leaves the list
-            ' with no selection.
             If cbAnzMess.Items.Item(i) = mOptPrg.AnzMaxMess.ToString Then
                 cbAnzMess.SelectedIndex = i
             End If

@@ -59,7 +59,8 @@ Public Class frmErrCol
     End Sub
 
     Public Sub ShowTree()
-        ' Any runtime error, such as mErr being Nothing, ends the method at L0 without raising it.
+        ' Any runtime error, such as mErr being Nothing, ends the filling at L0 without raising it;
+        ' the tree is redrawn there with what it holds.
         On Error GoTo L0
         Dim i, j, k, l, m, n As Integer
         Dim mErr1, mErr2, mErr3, mErr4, mErr5, mErr6 As JaldaVex.clsErrCol
@@ -97,8 +98,8 @@ Public Class frmErrCol
                 Next i
             Next m
         Next n
-        mTree.EndUpdate()
 L0:
+        mTree.EndUpdate()
     End Sub
 
     Private Sub MenuUsedOnClick(ByVal obj As Object, ByVal ea As EventArgs)

@@ -63,7 +63,7 @@ Public Class frmErrColBox
     End Sub
 
     ''' <summary>
-    ''' Same six-level fill as frmErrCol.ShowTree; errors end silently at L0.
+    ''' Same six-level fill as frmErrCol.ShowTree; errors end the filling silently at L0.
     ''' </summary>
     Public Sub ShowTree()
         On Error GoTo L0
@@ -99,8 +99,8 @@ Public Class frmErrColBox
                 Next i
             Next m
         Next n
-        mTree.EndUpdate()
 L0:
+        mTree.EndUpdate()
     End Sub
 
 #End Region

@@ -144,8 +144,9 @@ Public Class frmFileToFile
         If txtFileIn.Text.Trim() = "" Then Exit Sub
         Dim LFile As String = System.IO.Path.GetFileNameWithoutExtension(txtFileIn.Text)
         Dim Dir As String = System.IO.Path.GetDirectoryName(txtFileIn.Text)
-        ' Example: input "C:\data\in.csv" with suffix ".txt" gives "C:\data\in.txt". Any typed
-        ' output name is replaced whenever the input changes.
-        txtFileOut.Text = Dir & "\" & LFile & mSuffixFileOut
+        ' Example: input "C:\data\in.csv" with suffix ".txt" gives "C:\data\in.txt", and a bare
+        ' "in.csv" gives "in.txt". Any typed output name is replaced whenever the input changes.
+        If Dir <> "" Then Dir = Dir & System.IO.Path.DirectorySeparatorChar
+        txtFileOut.Text = Dir & LFile & mSuffixFileOut
     End Sub
 End Class

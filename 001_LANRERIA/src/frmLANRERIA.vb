@@ -173,8 +173,9 @@ Public Class frmLANRERIA
         PrgAktView()
         ShowMessdaten(PrjNext)
 ' Runtime errors jump here, and the success path also falls through to here. Either way, any
-' warnings collected from a readable file are shown after the project has opened.
+' warnings collected from a readable file, and a runtime error, are shown.
 L0:
+        If Err.Number <> 0 Then mErr.AddString(Err.Description)
         If mErr.Count > 0 Then
             mErr.Name = "Fehler beim Öffnen des Projektes " & PrjNext.Name
             ShowErrCol(mErr)
@@ -210,13 +211,14 @@ L1:
 
         If gOptPrg.Projekte.Count > 0 Then
             Cnt = gOptPrg.Projekte.Count
-            ' Each pass closes the window of the current active project. If any window is still
-            ' open afterwards (it refused to close), False is returned and no project is closed.
+            ' Each pass closes the windows of the current active project; its Messdaten window
+            ' closes the project in turn (event 7), and the next one becomes active. If that window
+            ' is still open afterwards (it refused to close), False is returned.
             For i = 0 To Cnt - 1
                 PrjX = gOptPrg.Projekte(0)
                 PrjName = gOptPrg.AktPrj.Name
                 ClosePrjWindows(PrjName)
-                If Not FindPrjWindow(PrjName) Is Nothing Then
+                If Not FindMdiFrm(WINNAME_STRECKEN & " " & PrjName) Is Nothing Then
                     Return False
                 End If
             Next
@@ -397,8 +399,8 @@ L0:
             End If
         Else
             ' With no Messdaten window open, there are no form edits to collect, so the project is
-            ' saved without the check.
-            rPrj.Save()
+            ' saved without the check; a new one still goes through Save As.
+            If Not rPrj.IsNewProjekt Then rPrj.Save() Else SavePrjAs()
         End If
 
     End Sub

@@ -82,8 +82,9 @@ L1:
 
     ''' <summary>
     ''' pos is a zero-based cursor. Afterwards it holds the start of the next token. It is -1 after
-    ''' a last token with no separator, -2 if it was negative on entry, and -3 at or past the end or
-    ''' with an empty separator. Example: "12;34" with pos 0 gives "12" and pos 3.
+    ''' a last token with no separator, -2 if it was negative on entry, and -3 at or past the end
+    ''' (a missing string counts as empty) or with an empty separator. Example: "12;34" with pos 0
+    ''' gives "12" and pos 3.
     ''' </summary>
     Public Function GetToken(ByVal SStr As String, ByRef pos As Integer, ByVal trenn As String) As String
         GetToken = ""
@@ -92,7 +93,7 @@ L1:
         If pos < 0 Then
             pos = -2 ' Fehler: Cursor nicht gesetzt
             Exit Function
-        ElseIf pos >= SStr.Length Then
+        ElseIf pos >= Len(SStr) Then
             GetToken = ""
             pos = -3 ' Fehler: Cursor aus dem String ?
             Exit Function

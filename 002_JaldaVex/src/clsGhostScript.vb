@@ -8,7 +8,7 @@ Public Class clsGhostScript
         Public intRevisionDate As Int32
     End Structure
 
-    Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal dest As IntPtr, ByVal source As IntPtr, ByVal bytes As Long)
+    Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal dest As IntPtr, ByVal source As IntPtr, ByVal bytes As IntPtr)
 
     'Returns information about the revision of the Ghostscript API dll.
     Public Declare Function gsapi_revision Lib "gsdll32.dll" (ByRef pGSRevisionInfo As GS_Revision, _
@@ -87,6 +87,7 @@ Public Class clsGhostScript
             End If
             i = i + 1
         Loop
+        got_handle.Free()
         AnsiZtoString = s_Renamed
 
     End Function

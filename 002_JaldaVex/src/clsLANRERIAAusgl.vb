@@ -455,6 +455,8 @@ Public Class clsLANRERIAAusgl
                     Else
                         FehlText = "Fehler undefiniert"
                     End If
+                    If errCol Is Nothing Then errCol = New clsErrCol
+                    errCol.AddString("Fehler " & KoeffiErg.ToString & " bei der Funktion KalEkon: " & FehlText)
                 End If
                 MessStre.StreckeAusgl = MessStre.StreckeHorz + StRes
             Next I1
@@ -487,6 +489,8 @@ Public Class clsLANRERIAAusgl
                     Else
                         FehlText = "Fehler undefiniert"
                     End If
+                    If errCol Is Nothing Then errCol = New clsErrCol
+                    errCol.AddString("Fehler " & KoeffiErg.ToString & " bei der Funktion KalZykl: " & FehlText)
                 End If
                 MessStre.StreckeAusgl = MessStre.StreckeHorz + StRes
                 ' This changes Sollstrecke in place, so adjusting the same measurements again

@@ -234,11 +234,12 @@ Public Class clsLANRERIALinie
                     ' mStrecken(n - 2) is the distance from pillar 1 to pillar n, so two stations
                     ' beyond pillar 1 give a difference. For example, stations 3 and 5 with
                     ' 35.3022 60.0861 141.2046 193.2701 give 193.2701 - 60.0861 = 133.1840.
+                    ' Station 0 stands at pillar 1, so station 0 and target 1 give 0.
                     If NrStand > 1 And NrZiel > 2 Then
                         strZiel = CStr(mStrecken.Item(NrZiel - 2))
                         strStand = CStr(mStrecken.Item(NrStand - 2))
                         myStrecke = CDbl(PToK(strZiel)) - CDbl(PToK(strStand))
-                    Else
+                    ElseIf NrZiel > 1 Then
                         myStrecke = CDbl(PToK(CStr(mStrecken.Item(NrZiel - 2))))
                     End If
                     GetSollStrecke = myStrecke

@@ -155,7 +155,7 @@ Public Class clsLANRERIALinien
                                         ' the same list.
                                         For k = 1 To AnzFolgeStrecken
                                             StrIniKeyI = "Strecken" & k.ToString
-                                            myErg = GetPrivateProfileString(StrIniSektion, StrIniKeyI, mystr1, myBuf, 260, Pfad)
+                                            myErg = GetPrivateProfileString(StrIniSektion, StrIniKeyI, "", myBuf, 260, Pfad)
                                             If myErg = 0 Then
                                                 myRetErrC.AddString("Keine Folgezeile " & (k).ToString & " mit Streckendaten in der Sektion [" & StrIniSektion & "] vorhanden")
                                             End If
@@ -176,10 +176,9 @@ Public Class clsLANRERIALinien
                                     myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
                                     If myErg > 0 Then
                                         mystr1 = Left(myBuf, myErg)
-                                        ' CDbl reads the coefficient with the current culture's
-                                        ' number format, while the distances and heights go
-                                        ' through PToK.
-                                        myLinie.KoeffAusdehnung = CDbl(mystr1)
+                                        ' Like the distances and heights, the coefficient goes
+                                        ' through PToK, so a decimal point reads as a comma.
+                                        myLinie.KoeffAusdehnung = CDbl(PToK(mystr1))
                                     End If
                                     ' One zero height per mark keeps AnzahlPunkte equal to the
                                     ' number of marks.

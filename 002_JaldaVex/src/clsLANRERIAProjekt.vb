@@ -2187,7 +2187,7 @@ leaveproc:
             i = i + 1
 
             w = CStr(ar(i))
-            mWetter = w.Substring(0, 24)
+            mWetter = Trim(w.Substring(0, 24))
             mDatum = Trim(w.Substring(24))
 
             i = i + 1
@@ -2441,8 +2441,9 @@ exitproc:
         FileClose(nr)
 
         Exit Sub
-' Errors are swallowed, so a failed append leaves no trace.
+' Errors are swallowed, so a failed append leaves no trace; the file is closed.
 errexit:
+        FileClose(nr)
 
     End Sub
 

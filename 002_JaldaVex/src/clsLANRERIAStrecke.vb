@@ -415,8 +415,9 @@ Public Class clsLANRERIAStrecke
 
 
     ''' <summary>
-    ''' Sums the squared deviations from MessMittel and divides by n - 1. For example, values 10.0
-    ''' and 10.2 give a mean of 10.1 and squares of 0.01 + 0.01 = 0.02, and 0.02 / 1 = 0.02.
+    ''' Sums the squared deviations from MessMittel, divides by n - 1 and takes the square root.
+    ''' For example, values 10.0 and 10.2 give a mean of 10.1 and squares of 0.01 + 0.01 = 0.02,
+    ''' and the root of 0.02 / 1 is about 0.141.
     ''' </summary>
     Public ReadOnly Property Standardabweichung() As Double
         Get
@@ -468,7 +469,7 @@ Public Class clsLANRERIAStrecke
                 ' With a single value the divisor n - 1 would be zero, so that case also returns
                 ' 0.
                 If dAnz > 1 Then
-                    sRes = dTemp / (dAnz - 1)
+                    sRes = Math.Sqrt(dTemp / (dAnz - 1))
                 Else
                     sRes = Nothing
                 End If

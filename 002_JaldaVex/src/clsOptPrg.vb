@@ -747,9 +747,8 @@ Public Class clsOptPrg
         ElseIf FileLogo <> "" Then
 
             Try
-                Dim fs As New FileStream(FileLogo, FileMode.Open, FileAccess.Read)
-                mInstLogo = Image.FromStream(fs)
-                fs.Close()
+                ' Read whole into a stream that stays open for the image, as for a coded file.
+                mInstLogo = Image.FromStream(New MemoryStream(File.ReadAllBytes(FileLogo)))
             Catch ex As Exception
                 Ret.AddString(ex.Message)
             End Try
@@ -829,9 +828,7 @@ Public Class clsOptPrg
             Ret.ErrCode = 2
         ElseIf FileImg <> "" Then
             Try
-                Dim fs As New FileStream(FileImg, FileMode.Open, FileAccess.Read)
-                rImg = Image.FromStream(fs)
-                fs.Close()
+                rImg = Image.FromStream(New MemoryStream(File.ReadAllBytes(FileImg)))
             Catch ex As Exception
                 Ret.AddString(ex.Message)
             End Try
@@ -928,6 +925,10 @@ Public Class clsOptPrg
         res = WritePrivateProfileString(key, Value, mAfgInstitution, Pfad)
         Value = "Beobachter"
         res = WritePrivateProfileString(key, Value, mBeobachter, Pfad)
+        Value = "Druckprofil"
+        res = WritePrivateProfileString(key, Value, mPrintProfil, Pfad)
+        Value = "Protokoll"
+        res = WritePrivateProfileString(key, Value, CStr(mProtmodus), Pfad)
 
         ' The return value of SaveUserOptions is not checked. Errors raised inside it still reach
         ' the On Error handler here.

@@ -777,6 +777,8 @@ Public Class clsProtokoll
 
         x = 154
 
+        ' The address and the evaluation block are drawn in rFont, so they are measured in it too.
+        rFontAkt = rFont
         strText = mPrj.OptPrg.InstFb
         sizF = graph.MeasureString(strText, rFontAkt)
         xnextLine = x - sizF.Width / 2
@@ -854,6 +856,9 @@ Public Class clsProtokoll
         ' The certificate draws its own footer, so the watermark and page number appear even if
         ' layout above changes.
         WriteProtFusszeile(graph)
+        For Each d As IDisposable In New IDisposable() {rFont, rFontDate, rFontFett, rFontKursiv, rFontKurInfo, rFontSmall, rFontEichamt, rFontRahmen, rPenStrich, rPenDoppelStrich}
+            d.Dispose()
+        Next
     End Sub
     ''' <summary>
     ''' Draws the page title and the instrument and reflector lines shared by the inner pages.
@@ -1848,8 +1853,8 @@ Public Class clsProtokoll
     Public Sub WriteProtToFile(ByVal Filename As String)
         Dim AnzFehlerBeob As Integer
         Dim AnzNichtGepr As Integer
-        ' Any runtime error jumps to the label at the end, so the method returns without raising
-        ' it.
+        ' Any runtime error jumps to the label at the end, where the file is closed, so the
+        ' method returns without raising it.
         On Error GoTo ErrorHandler
         Dim iFile As Integer
         Dim i As Integer
@@ -1944,8 +1949,8 @@ Public Class clsProtokoll
         If AnzNichtGepr > 0 Then
             PrintLine(iFile, "!!     :  Beobachtung nicht auf grobe Fehler untersucht")
         End If
-        FileClose(iFile)
 ErrorHandler:
+        FileClose(iFile)
     End Sub
     ''' <summary>
     ''' Summary page: unknowns and redundancy before and after the significance test, the

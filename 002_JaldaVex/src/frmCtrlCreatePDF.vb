@@ -118,8 +118,8 @@ Public Class frmCtrlCreatePDF
             If PrintDoc.PrinterSettings.IsValid Then 'Drucker mit gegebenem Namen gefunden
                 PrintDoc.DocumentName = fn
                 PrintDoc.PrinterSettings.PrintToFile = True
-                ' The driver output is written to the protocol's own file name.
-                PrintDoc.PrinterSettings.PrintFileName = mProt.Filename
+                ' The driver output goes to a .ps file of the protocol's folder and name.
+                PrintDoc.PrinterSettings.PrintFileName = Path.Combine(pfad, fn & SUFFIX_PS)
                 'Druckvorgang einleiten
                 PrintDoc.Print()
             Else

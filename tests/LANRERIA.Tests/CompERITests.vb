@@ -25,6 +25,16 @@ Public Class CompERITests
     End Sub
 
     <Fact>
+    Public Sub ArchiveFoldersWithTheSamePrefixDoNotEndTheScan()
+        Dim archiv = Path.GetDirectoryName(TempDatei("x"))
+        For i As Integer = 10 To 29
+            Directory.CreateDirectory(Path.Combine(archiv, i & "_Linie"))
+            Directory.CreateDirectory(Path.Combine(archiv, i & "_Alt"))
+        Next
+        Assert.Equal(20, New frmCompERI().GetDirStreckeFromDir(archiv).Count)
+    End Sub
+
+    <Fact>
     Public Sub MissingFolderGivesMessage()
         Assert.Contains("nicht gefunden", New frmCompERI().VergleicheERI("/gibt/es/nicht", Path.GetTempPath()).GetStringAll2(""))
     End Sub

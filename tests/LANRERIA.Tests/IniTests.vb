@@ -10,6 +10,8 @@ Public Class IniTests
         opt.AfgName = "Vermessungsamt Muster"
         opt.DirMess = "/tmp/messungen"
         opt.AnzMaxMess = 4
+        opt.PrintProfil = "PDF"
+        opt.Protmodus = 7
         For Each f In {"a.ERI", "b.ERI", "c.ERI", "d.ERI"}
             opt.RecentFiles.AddFile(f)
         Next
@@ -25,6 +27,8 @@ Public Class IniTests
         Assert.Equal("Vermessungsamt Muster", neu.AfgName)
         Assert.Equal("/tmp/messungen", neu.DirMess)
         Assert.Equal(4, neu.AnzMaxMess)
+        Assert.Equal("PDF", neu.PrintProfil)
+        Assert.Equal(7, neu.Protmodus)
         Assert.Equal(New Object() {"d.ERI", "a.ERI"}, neu.RecentFiles.Files.ToArray())
     End Sub
 

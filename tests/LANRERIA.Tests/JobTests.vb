@@ -84,6 +84,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CheckDataComparesWithNominalsAndSpread()
+        Dim prj = BeispielProjekt(Optionen())
+        prj.IsReduz = True
+        ' Station 0 stands at pillar 1; 1-2 has a spread of 7 cm.
+        prj.Messung.AddBeob("0;1;0.0000")
+        prj.Messung.AddBeob("1;2;35.3022;35.4022")
+        Dim meldungen = prj.CheckData().GetStringAll2("")
+        Assert.DoesNotContain("Strecke 0 - 1", meldungen)
+        Assert.Contains("Standardabweichung der Beobachtungen der Strecke 1-2 übersteigt 2 cm", meldungen)
+    End Sub
+
+    <Fact>
     Public Sub MessdatenWindowShowsTheProjectWithAnzMaxMessColumns()
         gOptPrg = Optionen()
         gOptPrg.AnzMaxMess = 4
@@ -95,6 +107,10 @@ Public Class JobTests
             Assert.Equal(12, frm.DataGridMess.Rows.Count - If(frm.DataGridMess.AllowUserToAddRows, 1, 0))
             Assert.Equal("Mess 4", frm.DataGridMess.Columns(5).Name)
             Assert.False(frm.DataGridMess.Columns.Contains("Mess 5"))
+            Assert.False(frm.IsChangedHeader())
+            frm.txtKommentar.Text = prj.Kommentar & " geändert"
+            Assert.True(frm.IsChangedHeader())
+            frm.txtKommentar.Text = prj.Kommentar
             Assert.Null(frm.GetDaten())
             Assert.Equal(12, prj.Messung.Count)
             frm.Close()
@@ -114,6 +130,23 @@ Public Class JobTests
             frm.MenChoosePrj.MenuItems(0).PerformClick()
             Assert.Equal("Unna", gOptPrg.AktPrj.Name)
             Assert.Equal("LANRERIA -  " & datei, frm.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AlleSchliessenClosesEveryProjectWhileAProjectFileIsShown()
+        gOptPrg = Optionen()
+        Dim kopie = TempDatei("Kopie.ERI")
+        BeispielProjekt(gOptPrg).SaveAs(kopie)
+        gOptPrg.RecentFiles.AddFile(kopie)
+        Using frm As New frmLANRERIA
+            frm.Filename = Path.Combine(ExeDir, "data", "Unna.ERI")
+            frm.Show()
+            frm.MenPrj.MenuItems.Cast(Of MenuItem).First(Function(m) m.Text = kopie).PerformClick()
+            Assert.Equal(2, gOptPrg.Projekte.Count)
+            frm.MenViewPrj.PerformClick()
+            frm.MenCloseAllPrj.PerformClick()
+            Assert.Equal(0, gOptPrg.Projekte.Count)
         End Using
     End Sub
 End Class

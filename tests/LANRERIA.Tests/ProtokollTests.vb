@@ -25,10 +25,14 @@ Public Class ProtokollTests
 
     <Fact>
     Public Sub ProtocolAsPdfThroughPrinterAndGhostScript()
-        Dim ps = TempDatei("Unna.ps")
-        Dim frm = PdfDialog("PDF", ps)
+        ' The printer writes a .ps file beside the protocol file, which stays as it is.
+        Dim protokoll = TempDatei("Unna.txt")
+        File.WriteAllText(protokoll, "Protokoll")
+        Dim frm = PdfDialog("PDF", protokoll)
         frm.ShowDialog()
         Assert.Null(frm.ErrCol)
+        Assert.Equal("Protokoll", File.ReadAllText(protokoll))
+        Dim ps = Path.ChangeExtension(protokoll, ".ps")
         Assert.StartsWith("%!PS", File.ReadAllText(ps))
         Dim pdf = Path.ChangeExtension(ps, ".pdf")
         Assert.Null(New clsGhostScript().ConvertFile(ps, pdf))
@@ -43,14 +47,14 @@ Public Class ProtokollTests
     End Sub
 
     ''' <summary>frmCtrlCreatePDF in PDF mode for the evaluated sample project.</summary>
-    Private Function PdfDialog(ByVal drucker As String, ByVal ps As String) As frmCtrlCreatePDF
+    Private Function PdfDialog(ByVal drucker As String, ByVal protokoll As String) As frmCtrlCreatePDF
         Dim opt = Optionen()
         Dim prj = BeispielProjekt(opt)
         prj.StarteAuswertung(opt.Nant)
         Dim prot As New clsProtokoll
         prot.Projekt = prj
         prot.Protmodus = opt.Protmodus
-        prot.Filename = ps
+        prot.Filename = protokoll
         Dim frm As New frmCtrlCreatePDF
         frm.Protokoll = prot
         frm.PrintProfil = drucker

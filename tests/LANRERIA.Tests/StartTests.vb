@@ -37,4 +37,16 @@ Public Class StartTests
         Assert.Contains("Version zu Betreiberinfos veraltet", err.GetStringAll2(""))
         Assert.Contains("AnzKals < 1", err.GetStringAll2(""))
     End Sub
+
+    <Fact>
+    Public Sub RailWithAMissingContinuationKeyAndADecimalPointCoefficient()
+        Dim datei = TempDatei("Linien.dat")
+        File.WriteAllText(datei, "[ERICHKALS]" & vbCrLf & "Version=20150224" & vbCrLf & "AnzKals=1" & vbCrLf & "[KAL1]" & vbCrLf &
+                          "Key=51" & vbCrLf & "Name=Schiene" & vbCrLf & "Strecken=0.0 1.0" & vbCrLf & "AnzFStrecken=3" & vbCrLf &
+                          "Strecken1=2.0" & vbCrLf & "Strecken3=3.0" & vbCrLf & "KoeffAusdehnung=0.0000115" & vbCrLf)
+        Dim linien As New clsLANRERIALinien
+        Assert.Contains("Keine Folgezeile 2 mit Streckendaten in der Sektion [KAL1] vorhanden", linien.ReadFromIniFile(datei).GetStringAll2(""))
+        Assert.Equal(New Object() {"0.0", "1.0", "2.0", "3.0"}, linien(51).Strecken.ToArray())
+        Assert.Equal(0.0000115, linien(51).KoeffAusdehnung)
+    End Sub
 End Class
