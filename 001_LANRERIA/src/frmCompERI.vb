@@ -48,7 +48,7 @@ Public Class frmCompERI
             Ergebnis.AddString("Quellordner oder Archivordner nicht gefunden")
             Return Ergebnis
         End If
-        Dateien = GetFilenamesFromDir(Quelle, SUFFIX_DAT)
+        Dateien = GetFilenamesFromDir(Quelle, SUFFIX_ERI)
         If Dateien Is Nothing Then
             Ergebnis.AddString("Keine ERI-Dateien im Quellordner")
             Return Ergebnis

@@ -2,10 +2,10 @@ Public Module modLANRERIATools
     Public Const USER_STANDARD As Integer = 0
     Public Const USER_POWER As Integer = 2
     Public Const MAX_PATH As Integer = 260
-    Public Const SUFFIX_DAT As String = ".ERI" 'Datei von LANRERIA
-    Public Const SUFFIX_DAT2 As String = ".EIN" 'als Einstellungsfile
-    Public Const SUFFIX_DAT3 As String = ".DAT" 'von Prokon
-    Public Const SUFFIX_DAT4 As String = ".TXT" 'Allgemein
+    Public Const SUFFIX_ERI As String = ".ERI" 'Datei von LANRERIA
+    Public Const SUFFIX_EIN As String = ".EIN" 'als Einstellungsfile
+    Public Const SUFFIX_DAT As String = ".DAT" 'von Prokon
+    Public Const SUFFIX_TXT As String = ".TXT" 'Allgemein
 
     ''' <summary>
     ''' Example: 10 inch × 2.54 = 25.4 cm.

@@ -9,38 +9,38 @@ Public Class clsErrCol
 
     Public Overrides Function Add(ByVal value As Object) As Integer
 
-        Dim obj2 As clsErrCol
+        Dim col As clsErrCol
 
-        obj2 = CType(value, clsErrCol)
+        col = CType(value, clsErrCol)
 
-        If obj2.ErrCode = 0 Then
+        If col.ErrCode = 0 Then
             If Me.Count = 0 Then
-                mErrCode = obj2.ErrCode
+                mErrCode = col.ErrCode
             End If
         Else
-            mErrCode = obj2.ErrCode
+            mErrCode = col.ErrCode
         End If
 
-        Return MyBase.Add(obj2)
+        Return MyBase.Add(col)
 
     End Function
     Public Sub AddCol(ByVal value As Object)
 
         Dim i As Integer
-        Dim obj2 As clsErrCol
+        Dim col As clsErrCol
 
-        obj2 = CType(value, clsErrCol)
+        col = CType(value, clsErrCol)
 
-        For i = 0 To obj2.Count - 1
-            Me.Add(obj2(i))
+        For i = 0 To col.Count - 1
+            Me.Add(col(i))
         Next
 
-        If obj2.ErrCode = 0 Then
+        If col.ErrCode = 0 Then
             If Me.Count = 0 Then
-                mErrCode = obj2.ErrCode
+                mErrCode = col.ErrCode
             End If
         Else
-            mErrCode = obj2.ErrCode
+            mErrCode = col.ErrCode
         End If
 
 
@@ -62,18 +62,18 @@ Public Class clsErrCol
         End Set
     End Property
     Public Sub AddString(ByVal s As String)
-        Dim gimacol As New clsErrCol
-        gimacol.Name = s
-        gimacol.ErrCode = Me.ErrCode
-        Me.Add(gimacol)
+        Dim col As New clsErrCol
+        col.Name = s
+        col.ErrCode = Me.ErrCode
+        Me.Add(col)
 
     End Sub
     Public Function AddString(ByVal s As String, ByVal ErrCode2 As Integer) As clsErrCol
-        Dim gimacol As New clsErrCol
-        gimacol.Name = s
-        gimacol.ErrCode = ErrCode2
-        Me.Add(gimacol)
-        Return gimacol
+        Dim col As New clsErrCol
+        col.Name = s
+        col.ErrCode = ErrCode2
+        Me.Add(col)
+        Return col
 
     End Function
     Public Sub AddStrField(ByVal s As String)
@@ -81,12 +81,12 @@ Public Class clsErrCol
 
         If ar IsNot Nothing Then
             Dim i As Integer
-            Dim gi1 As String
+            Dim zeile As String
             Dim col As clsErrCol
             For i = 0 To ar.Count - 1
-                gi1 = ar(i)
+                zeile = ar(i)
                 col = New clsErrCol
-                col.Name = gi1
+                col.Name = zeile
                 Me.Add(col)
             Next
 
@@ -94,9 +94,9 @@ Public Class clsErrCol
 
     End Sub
     Public Sub InsertString(ByVal s As String)
-        Dim gimacol As New clsErrCol
-        gimacol.Name = s
-        Me.Insert(0, gimacol)
+        Dim col As New clsErrCol
+        col.Name = s
+        Me.Insert(0, col)
 
     End Sub
 

@@ -62,7 +62,7 @@ Public Class clsGhostScript
     End Function
     Public Function AnsiZtoString(ByVal strz As IntPtr) As String
 
-        Dim s_Renamed As String
+        Dim s As String
         Dim got(0 To 1) As Byte
         Dim ptr As IntPtr
         Dim gotone As Boolean
@@ -74,7 +74,7 @@ Public Class clsGhostScript
         Dim i As Integer
 
         i = 0
-        s_Renamed = ""
+        s = ""
         Do While gotone
 
             ptr = New IntPtr(strz.ToInt64 + i)
@@ -83,12 +83,12 @@ Public Class clsGhostScript
             If got(0) = 0 Then
                 gotone = False
             Else
-                s_Renamed = s_Renamed & Chr(got(0))
+                s = s & Chr(got(0))
             End If
             i = i + 1
         Loop
         got_handle.Free()
-        AnsiZtoString = s_Renamed
+        AnsiZtoString = s
 
     End Function
     Private Function CallGS(ByVal astrGSArgs() As String) As clsErrCol
