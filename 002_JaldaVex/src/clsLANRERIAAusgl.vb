@@ -155,10 +155,10 @@ Public Class clsLANRERIAAusgl
     ''' Returns Nothing on success, otherwise a clsErrCol with one German message; on error no
     ''' results are written back.
     ''' </summary>
-    Public Function BerechneAusgleichung2(ByVal Lo1 As Double) As clsErrCol
+    Public Function BerechneAusgleichung(ByVal Lo1 As Double) As clsErrCol
         Dim MessStre As clsLANRERIAStrecke
         Dim Loesch As Integer
-        Dim ZZZ As Double
+        Dim StResMax As Double
         Dim I1 As Integer
         Dim sollStrecken() As Double
         Dim StreckeHorz() As Double
@@ -236,7 +236,7 @@ Public Class clsLANRERIAAusgl
         ' instead for four cyclic coefficients.
         If mLinie.IsSchiene = False Then
             x1 = 0
-            KoeffiNho = 2
+            KoeffiNho = K10K20
         Else
             x1 = 1
             KoeffiNho = 0
@@ -503,24 +503,24 @@ Public Class clsLANRERIAAusgl
         ' Needs at least one measurement. On a rail it compares against the already shifted
         ' Sollstrecke.
         MessStre = mMessung(0)
-        ZZZ = Math.Abs(MessStre.Sollstrecke - MessStre.StreckeHorz)
+        StResMax = Math.Abs(MessStre.Sollstrecke - MessStre.StreckeHorz)
         For I1 = 0 To mMessung.Count - 1
             MessStre = mMessung(I1)
             StRes = Math.Abs(MessStre.Sollstrecke - MessStre.StreckeHorz)
-            If StRes > ZZZ Then ZZZ = StRes
+            If StRes > StResMax Then StResMax = StRes
         Next I1
 
-        mVMax1 = ZZZ
+        mVMax1 = StResMax
 
         MessStre = mMessung(0)
 
-        ZZZ = Math.Abs(MessStre.ResBeob)
+        StResMax = Math.Abs(MessStre.ResBeob)
         For I1 = 0 To mMessung.Count - 1
             MessStre = mMessung(I1)
             StRes = Math.Abs(MessStre.ResBeob)
-            If StRes > ZZZ Then ZZZ = StRes
+            If StRes > StResMax Then StResMax = StRes
         Next I1
-        mMaxRes = ZZZ
+        mMaxRes = StResMax
 
         If errCol Is Nothing Then
             PrepareResultIter()
@@ -588,106 +588,106 @@ Public Class clsLANRERIAAusgl
         Dim res As clsIterResult
         Dim resPrev As clsIterResult = Nothing
         If mIterResults.Count > 0 Then
-            Dim res_0 As clsIterResult = mIterResults(0)
-            mNMinusULast = res_0.NMinusU
-            mS0BeobLast = res_0.S0Beob
-            ' IsSchiene must not change after BerechneAusgleichung2, because results built in the
+            Dim resAkt As clsIterResult = mIterResults(0)
+            mNMinusULast = resAkt.NMinusU
+            mS0BeobLast = resAkt.S0Beob
+            ' IsSchiene must not change after BerechneAusgleichung, because results built in the
             ' other mode hold Nothing for these constants.
             If Not mLinie.IsSchiene Then
                 If mIterResults.Count > 1 Then
                     For i = 0 To mIterResults.Count - 2
-                        res_0 = mIterResults(i)
+                        resAkt = mIterResults(i)
                         res = mIterResults(i + 1)
 
-                        WorkKoNext(res_0.K10, res.K10)
-                        WorkKoNext(res_0.K20, res.K20)
+                        WorkKoNext(resAkt.K10, res.K10)
+                        WorkKoNext(resAkt.K20, res.K20)
                     Next
                 End If
-                res_0 = mIterResults(mIterResults.Count - 1)
+                resAkt = mIterResults(mIterResults.Count - 1)
                 If mIterResults.Count > 1 Then
                     resPrev = mIterResults(mIterResults.Count - 2)
                 End If
-                WorkKoPrev(res_0, resPrev, 10)
-                WorkKoPrev(res_0, resPrev, 20)
+                WorkKoPrev(resAkt, resPrev, 10)
+                WorkKoPrev(resAkt, resPrev, 20)
 
 
                 ' Only the final pass counts, so the fields end up holding the last iteration.
                 For i = 0 To mIterResults.Count - 1
-                    res_0 = mIterResults(i)
-                    mK10Last = res_0.K10
-                    mK20Last = res_0.K20
+                    resAkt = mIterResults(i)
+                    mK10Last = resAkt.K10
+                    mK20Last = resAkt.K20
                 Next
-                res_0 = mIterResults(mIterResults.Count - 1)
+                resAkt = mIterResults(mIterResults.Count - 1)
             Else
-                'Bestimme Vergleichswerte aus res_0
+                'Bestimme Vergleichswerte aus resAkt
                 If mIterResults.Count > 1 Then
                     ' These values are overwritten by the last iteration below.
-                    res_0 = mIterResults(mIterResults.Count - 2)
-                    mNMinusULast = res_0.NMinusU
-                    res_0 = mIterResults(mIterResults.Count - 1)
-                    mS0BeobLast = res_0.S0Beob
+                    resAkt = mIterResults(mIterResults.Count - 2)
+                    mNMinusULast = resAkt.NMinusU
+                    resAkt = mIterResults(mIterResults.Count - 1)
+                    mS0BeobLast = resAkt.S0Beob
 
 
                     'normiere alle kons. Koeffizienten
                     For i = 0 To mIterResults.Count - 2
-                        res_0 = mIterResults(i)
+                        resAkt = mIterResults(i)
                         res = mIterResults(i + 1)
 
-                        WorkKoNext(res_0.K11, res.K11)
-                        WorkKoNext(res_0.K12, res.K12)
-                        WorkKoNext(res_0.K21, res.K21)
-                        WorkKoNext(res_0.K22, res.K22)
+                        WorkKoNext(resAkt.K11, res.K11)
+                        WorkKoNext(resAkt.K12, res.K12)
+                        WorkKoNext(resAkt.K21, res.K21)
+                        WorkKoNext(resAkt.K22, res.K22)
                     Next
                 End If
                 'Prepare output for last iteration
-                res_0 = mIterResults(mIterResults.Count - 1)
+                resAkt = mIterResults(mIterResults.Count - 1)
                 If mIterResults.Count > 1 Then
                     resPrev = mIterResults(mIterResults.Count - 2)
                 Else
                     resPrev = Nothing
                 End If
 
-                WorkKoPrev(res_0, resPrev, 11)
-                WorkKoPrev(res_0, resPrev, 12)
-                WorkKoPrev(res_0, resPrev, 21)
-                WorkKoPrev(res_0, resPrev, 22)
+                WorkKoPrev(resAkt, resPrev, 11)
+                WorkKoPrev(resAkt, resPrev, 12)
+                WorkKoPrev(resAkt, resPrev, 21)
+                WorkKoPrev(resAkt, resPrev, 22)
 
                 'store last results
                 For i = 0 To mIterResults.Count - 1
-                    res_0 = mIterResults(i)
+                    resAkt = mIterResults(i)
 
-                    mK11Last = res_0.K11
-                    mK12Last = res_0.K12
-                    mK21Last = res_0.K21
-                    mK22Last = res_0.K22
+                    mK11Last = resAkt.K11
+                    mK12Last = resAkt.K12
+                    mK21Last = resAkt.K21
+                    mK22Last = resAkt.K22
 
                 Next
 
 
             End If
             ' Both branches end with the last iteration's degrees of freedom and S0.
-            res_0 = mIterResults(mIterResults.Count - 1)
-            mNMinusULast = res_0.NMinusU
-            mS0BeobLast = res_0.S0Beob
+            resAkt = mIterResults(mIterResults.Count - 1)
+            mNMinusULast = resAkt.NMinusU
+            mS0BeobLast = resAkt.S0Beob
         End If
     End Sub
     ''' <summary>
-    ''' StatusN 1 means significant now and in the next iteration, 3 means significant only now, and
-    ''' 0 means not significant.
+    ''' StatusN STAT_SIG_A means significant now and in the next iteration, STAT_SIG_NO significant
+    ''' only now, and STAT_SIG_OHNE not significant.
     ''' </summary>
     Private Sub WorkKoNext(ByVal rKo As clsKalKonst, _
                            ByVal rKoN As clsKalKonst)
         rKo.IsSigN = False
         If rKo.BerIsSig Then
-            If rKoN.BerIsSig Then rKo.StatusN = 1 : rKo.IsSigN = True Else rKo.StatusN = 3
+            If rKoN.BerIsSig Then rKo.StatusN = clsKalKonst.STAT_SIG_A : rKo.IsSigN = True Else rKo.StatusN = clsKalKonst.STAT_SIG_NO
         Else
-            rKo.StatusN = 0
+            rKo.StatusN = clsKalKonst.STAT_SIG_OHNE
         End If
     End Sub
 
     ''' <summary>
-    ''' For the final iteration, a significant constant gets 2. Otherwise it gets 0, or 3 when there
-    ''' is no earlier iteration. The callers pass 10 and 20 for a baseline and 11, 12, 21, 22 for a
+    ''' For the final iteration, a significant constant gets STAT_SIG_YES. Otherwise it gets
+    ''' STAT_SIG_OHNE, or STAT_SIG_NO when there is no earlier iteration. The callers pass 10 and 20 for a baseline and 11, 12, 21, 22 for a
     ''' rail.
     ''' </summary>
     Private Sub WorkKoPrev(ByVal rResult As clsIterResult, _
@@ -699,15 +699,15 @@ Public Class clsLANRERIAAusgl
         ko.IsSigN = False
         If ko.BerIsSig Then
             ko.IsSigN = True
-            ko.StatusN = 2
+            ko.StatusN = clsKalKonst.STAT_SIG_YES
         Else
             If Not rResPrev Is Nothing Then
                 koP = rResPrev.GetKalKonstByKenn(KennKo)
 
 
-                ko.StatusN = 0
+                ko.StatusN = clsKalKonst.STAT_SIG_OHNE
             Else
-                ko.StatusN = 3
+                ko.StatusN = clsKalKonst.STAT_SIG_NO
             End If
         End If
     End Sub

@@ -45,19 +45,19 @@ Public Class clsLANRERIALinien
         Else
 
 
-            ' A buffer of 260 null characters, matching the size passed to each call.
+            ' A buffer of MAX_PATH null characters, matching the size passed to each call.
             ' GetPrivateProfileString returns the number of characters copied, so Left trims the
-            ' buffer to the value. Longer values are cut at 259 characters, which is why long
+            ' buffer to the value. Longer values are cut at MAX_PATH - 1 characters, which is why long
             ' distance lists go into continuation keys.
             myBuf = vbNullChar
-            For i = 1 To 259
+            For i = 1 To MAX_PATH - 1
                 myBuf = myBuf & vbNullChar
             Next i
 
 
             StrIniSektion = SEKT_ERICHKALS
             StrIniKey = "Version"
-            myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+            myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
             If (myErg = 0) Then
                 myRetErrC.AddString("Versionskennung zu Kalibrierstrecken nicht in Datei gefunden")
                 myRetErrC.AddString("Überprüfen Sie die Datei " & Pfad)
@@ -73,7 +73,7 @@ Public Class clsLANRERIALinien
                     ' the exception leaves this method.
                     mystr1 = CStr(j)
                     StrIniKey = "AnzKals"
-                    myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+                    myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
                     strVers = Left(myBuf, myErg)
 
                     j = CInt(strVers)
@@ -90,7 +90,7 @@ Public Class clsLANRERIALinien
                                 myLinie = New clsLANRERIALinie
                                 mystr1 = ""
                                 StrIniKey = "Key"
-                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
                                 If myErg > 0 Then
                                     myLinie.Key = CInt(Left(myBuf, myErg))
                                 Else
@@ -105,7 +105,7 @@ Public Class clsLANRERIALinien
                                 ' fires only for an empty value.
                                 mystr1 = "Name Einrichtung" & i.ToString
                                 StrIniKey = "Name"
-                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
                                 If myErg = 0 Then
                                     myRetErrC.AddString("Kein Name für die Kalibriereinrichtung in der Sektion [" & StrIniSektion & "] vorhanden")
                                 End If
@@ -116,7 +116,7 @@ Public Class clsLANRERIALinien
                                 If myLinie.Key < 50 Then
                                     mystr1 = ""
                                     StrIniKey = "Hoehen"
-                                    myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+                                    myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
                                     If myErg > 0 Then
                                         mystr1 = Left(myBuf, myErg)
                                         ' Value errors are collected, but the line is still added
@@ -132,7 +132,7 @@ Public Class clsLANRERIALinien
 
                                 mystr1 = ""
                                 StrIniKey = "Strecken"
-                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
                                 If myErg > 0 Then
                                     mystr1 = Left(myBuf, myErg)
                                     myErrC = myLinie.AddStrecken(mystr1)
@@ -145,7 +145,7 @@ Public Class clsLANRERIALinien
 
                                 mystr1 = ""
                                 StrIniKey = "AnzFStrecken"
-                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+                                myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
                                 If myErg > 0 Then
                                     AnzFolgeStrecken = CInt(Left(myBuf, myErg))
                                     If AnzFolgeStrecken > 0 Then
@@ -155,7 +155,7 @@ Public Class clsLANRERIALinien
                                         ' the same list.
                                         For k = 1 To AnzFolgeStrecken
                                             StrIniKeyI = "Strecken" & k.ToString
-                                            myErg = GetPrivateProfileString(StrIniSektion, StrIniKeyI, "", myBuf, 260, Pfad)
+                                            myErg = GetPrivateProfileString(StrIniSektion, StrIniKeyI, "", myBuf, MAX_PATH, Pfad)
                                             If myErg = 0 Then
                                                 myRetErrC.AddString("Keine Folgezeile " & (k).ToString & " mit Streckendaten in der Sektion [" & StrIniSektion & "] vorhanden")
                                             End If
@@ -173,7 +173,7 @@ Public Class clsLANRERIALinien
                                 If myLinie.Key >= 50 Then  ' Schiene: Abstand der Marken aus Punkten berechnen
                                     mystr1 = ""
                                     StrIniKey = "KoeffAusdehnung"
-                                    myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, 260, Pfad)
+                                    myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
                                     If myErg > 0 Then
                                         mystr1 = Left(myBuf, myErg)
                                         ' Like the distances and heights, the coefficient goes

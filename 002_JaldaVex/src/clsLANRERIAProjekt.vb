@@ -1032,7 +1032,7 @@ exitproc:
         tok(6) = strTypInstr
         tok(7) = "_"
         tok(8) = strNrInstr
-        tok(9) = ".ERI"
+        tok(9) = SUFFIX_ERI
 
         s = String.Concat(tok)
 
@@ -1353,8 +1353,8 @@ exitproc:
             If Not msg Is Nothing Then
                 mErrCode = mErrCode Or ERR_MESSUNG
                 CheckData.Add(msg)
-                ' An ErrCode of -1 from the measurement check ends all further checking.
-                If msg.ErrCode = -1 Then GoTo exitproc
+                ' An ErrCode of ERRCOL_ERROR from the measurement check ends all further checking.
+                If msg.ErrCode = clsErrCol.ERRCOL_ERROR Then GoTo exitproc
                 nmess = msg.Count
             End If
 
@@ -1971,7 +1971,7 @@ leaveproc:
         mAusgl.Messung = mMessung
         mAusgl.Linie = mAktEichlinie
         Dim msgAW As clsErrCol
-        msgAW = mAusgl.BerechneAusgleichung2(DblLo)
+        msgAW = mAusgl.BerechneAusgleichung(DblLo)
         If Not msgAW Is Nothing Then
             StarteMultiAuswertung.Add(msgAW)
         End If
@@ -2025,7 +2025,7 @@ leaveproc:
         mAusgl = New clsLANRERIAAusgl
         mAusgl.Messung = mMessung
         mAusgl.Linie = mAktEichlinie
-        msgTag = mAusgl.BerechneAusgleichung2(DblLo)
+        msgTag = mAusgl.BerechneAusgleichung(DblLo)
         If Not msgTag Is Nothing Then StarteAuswertung.Add(msgTag)
         If StarteAuswertung.Count = 0 Then StarteAuswertung = Nothing
 
@@ -2090,42 +2090,41 @@ leaveproc:
 
     Private Sub CutWerte()
 
-        ' The limits match the MAXL constants: Kf 5, coefficients 4, Lo, Lambda and No 6, heights
-        ' 5. Every field has to hold a string here, because .Length throws on Nothing.
-        If mKf.Length > 5 Then mKf = mKf.Substring(0, 5)
-        If mK11.Length > 4 Then mK11 = mK11.Substring(0, 4)
-        If mK12.Length > 4 Then mK12 = mK12.Substring(0, 4)
-        If mK21.Length > 4 Then mK21 = mK21.Substring(0, 4)
-        If mK22.Length > 4 Then mK22 = mK22.Substring(0, 4)
+        ' Every field has to hold a string here, because .Length throws on Nothing.
+        If mKf.Length > MAXL_KF Then mKf = mKf.Substring(0, MAXL_KF)
+        If mK11.Length > MAXL_FOURIER Then mK11 = mK11.Substring(0, MAXL_FOURIER)
+        If mK12.Length > MAXL_FOURIER Then mK12 = mK12.Substring(0, MAXL_FOURIER)
+        If mK21.Length > MAXL_FOURIER Then mK21 = mK21.Substring(0, MAXL_FOURIER)
+        If mK22.Length > MAXL_FOURIER Then mK22 = mK22.Substring(0, MAXL_FOURIER)
 
-        If mLo.Length > 6 Then mLo = mLo.Substring(0, 6)
-        If mLambda.Length > 6 Then mLambda = mLambda.Substring(0, 6)
+        If mLo.Length > MAXL_LO Then mLo = mLo.Substring(0, MAXL_LO)
+        If mLambda.Length > MAXL_LAMBDA Then mLambda = mLambda.Substring(0, MAXL_LAMBDA)
 
-        If mTypInstr.Length > 30 Then mTypInstr = mTypInstr.Substring(0, 30)
-        If mNrInstr.Length > 20 Then mNrInstr = mNrInstr.Substring(0, 20)
-        If mDHoeheInstr.Length > 5 Then mDHoeheInstr = mDHoeheInstr.Substring(0, 5)
-        If mDHoeheRef.Length > 5 Then mDHoeheRef = mDHoeheRef.Substring(0, 5)
+        If mTypInstr.Length > MAXL_INSTRTYP Then mTypInstr = mTypInstr.Substring(0, MAXL_INSTRTYP)
+        If mNrInstr.Length > MAXL_INSTRNR Then mNrInstr = mNrInstr.Substring(0, MAXL_INSTRNR)
+        If mDHoeheInstr.Length > MAXL_GRHOEHE Then mDHoeheInstr = mDHoeheInstr.Substring(0, MAXL_GRHOEHE)
+        If mDHoeheRef.Length > MAXL_GRHOEHE Then mDHoeheRef = mDHoeheRef.Substring(0, MAXL_GRHOEHE)
         'bisher in Projektdatei nur 80 Stellen vorgesehen
         If mKommentar.Length > MAXL_KOMMENTAR Then mKommentar = mKommentar.Substring(0, MAXL_KOMMENTAR)
 
 
-        If mDatum.Length > clsLANRERIAProjekt.MAXL_DATUM Then mDatum = mDatum.Substring(0, clsLANRERIAProjekt.MAXL_DATUM)
-        If mDatumSchiene.Length > clsLANRERIAProjekt.MAXL_DATUM Then mDatumSchiene = mDatumSchiene.Substring(0, clsLANRERIAProjekt.MAXL_DATUM)
-        If mDatumFreq.Length > clsLANRERIAProjekt.MAXL_DATUM Then mDatumFreq = mDatumFreq.Substring(0, clsLANRERIAProjekt.MAXL_DATUM)
+        If mDatum.Length > MAXL_DATUM Then mDatum = mDatum.Substring(0, MAXL_DATUM)
+        If mDatumSchiene.Length > MAXL_DATUM Then mDatumSchiene = mDatumSchiene.Substring(0, MAXL_DATUM)
+        If mDatumFreq.Length > MAXL_DATUM Then mDatumFreq = mDatumFreq.Substring(0, MAXL_DATUM)
 
 
-        If mBezugsbrechungszahl.Length > 6 Then mBezugsbrechungszahl = mBezugsbrechungszahl.Substring(0, 6)
+        If mBezugsbrechungszahl.Length > MAXL_NO Then mBezugsbrechungszahl = mBezugsbrechungszahl.Substring(0, MAXL_NO)
 
-        If mNameSchiene.Length > 20 Then mNameSchiene = mNameSchiene.Substring(0, 20)
-        If mNameFreq.Length > 20 Then mNameFreq = mNameFreq.Substring(0, 20)
+        If mNameSchiene.Length > MAXL_ANLAGE Then mNameSchiene = mNameSchiene.Substring(0, MAXL_ANLAGE)
+        If mNameFreq.Length > MAXL_ANLAGE Then mNameFreq = mNameFreq.Substring(0, MAXL_ANLAGE)
 
 
-        If mWetter.Length > 30 Then mWetter = mWetter.Substring(0, 30)
-        If mAuswerter.Length > 20 Then mAuswerter = mAuswerter.Substring(0, 20)
-        If mBeobachter.Length > 20 Then mBeobachter = mBeobachter.Substring(0, 20)
+        If mWetter.Length > MAXL_WETTER Then mWetter = mWetter.Substring(0, MAXL_WETTER)
+        If mAuswerter.Length > MAXL_AUSWERTER Then mAuswerter = mAuswerter.Substring(0, MAXL_AUSWERTER)
+        If mBeobachter.Length > MAXL_BEOBACHTER Then mBeobachter = mBeobachter.Substring(0, MAXL_BEOBACHTER)
 
-        If mReflektor.Length > 30 Then mReflektor = mReflektor.Substring(0, 30)
-        If mAfgName.Length > 30 Then mAfgName = mAfgName.Substring(0, 30)
+        If mReflektor.Length > MAXL_REFL Then mReflektor = mReflektor.Substring(0, MAXL_REFL)
+        If mAfgName.Length > MAXL_STELLE Then mAfgName = mAfgName.Substring(0, MAXL_STELLE)
 
 
         mMessung.CutWerte()
@@ -2137,7 +2136,7 @@ leaveproc:
         For i = 0 To mDHoehen3.Count - 1
             DHoehen = CType(mDHoehen3(i), clsERICHDHoehe)
             strDHoehe = DHoehen.Wert
-            If strDHoehe.Length > 5 Then DHoehen.Wert = strDHoehe.Substring(0, 5)
+            If strDHoehe.Length > MAXL_GRHOEHE Then DHoehen.Wert = strDHoehe.Substring(0, MAXL_GRHOEHE)
         Next i
 
     End Sub
@@ -2159,7 +2158,7 @@ leaveproc:
 
         ' The project file name is derived before the input is read: same folder and base name,
         ' extension .ERI. It is set even if reading fails.
-        mFilename = strPath & "\" & System.IO.Path.GetFileNameWithoutExtension(pfad) & ".ERI"
+        mFilename = strPath & "\" & System.IO.Path.GetFileNameWithoutExtension(pfad) & SUFFIX_ERI
 
         ReadFromAED = LoadStrArFromFile(pfad, ar)
         If ReadFromAED Is Nothing Then
@@ -2496,8 +2495,8 @@ errexit:
 
         End If
 
-        ' The result is cut to 20 characters, the same as MAXL_INSTRNR. Digits past that are lost.
-        If st.Length > 20 Then st = st.Substring(0, 20)
+        ' The result is cut to MAXL_INSTRNR characters. Digits past that are lost.
+        If st.Length > MAXL_INSTRNR Then st = st.Substring(0, MAXL_INSTRNR)
         Return st
 
 

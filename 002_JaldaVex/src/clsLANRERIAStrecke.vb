@@ -960,7 +960,7 @@ Public Class clsLANRERIAStrecke
         End If
 
         If cCol.Count > 0 Then
-            cCol.ErrCode = -1
+            cCol.ErrCode = clsErrCol.ERRCOL_ERROR
         End If
         ' Nothing, not an empty collection, signals that all checks passed.
         If cCol.Count = 0 Then

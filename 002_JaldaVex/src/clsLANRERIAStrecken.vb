@@ -672,7 +672,7 @@ Public Class clsLANRERIAStrecken
                 LineRead = LineInput(htmlFileNr)
                 ColErrStrecke = AddBeob(LineRead)
                 If Not ColErrStrecke Is Nothing Then
-                    If ColErrStrecke.ErrCode = -1 Then
+                    If ColErrStrecke.ErrCode = clsErrCol.ERRCOL_ERROR Then
                         htmlStrPrev = "Fehler"
                     Else
                         htmlStrPrev = "Warnung"
@@ -693,7 +693,7 @@ Public Class clsLANRERIAStrecken
 
         FileClose(htmlFileNr)
         If colErr.Count > 0 Then
-            If colErr.ErrCode = -1 Then
+            If colErr.ErrCode = clsErrCol.ERRCOL_ERROR Then
                 htmlStrPrev = "Fehler"
             Else
                 htmlStrPrev = "Warnung"

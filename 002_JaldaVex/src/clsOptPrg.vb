@@ -429,7 +429,7 @@ Public Class clsOptPrg
     ' Konstruktor der Klasse
     Public Sub New()
         ' Standardeinstellungen
-        mProtmodus = 447
+        mProtmodus = clsProtokoll.PROT_STANDARD
         mAnzMaxMess = 6
         mNant = 2
     End Sub
@@ -444,8 +444,8 @@ Public Class clsOptPrg
         Dim Path As String
         Dim Value As String = ""
         Dim Version As String
-        ' 260 characters matches the size passed to every read. Longer values come back cut off.
-        Dim Buffer As String = New String(CChar(vbNullChar), 260)
+        ' MAX_PATH characters matches the size passed to every read. Longer values come back cut off.
+        Dim Buffer As String = New String(CChar(vbNullChar), MAX_PATH)
 
         key = "LANRERIA"
         If Not MultiUser Then
@@ -463,7 +463,7 @@ Public Class clsOptPrg
             End If
 
             ' Check Version
-            res = GetPrivateProfileString(key, "Version", Value, Buffer, 260, Path)
+            res = GetPrivateProfileString(key, "Version", Value, Buffer, MAX_PATH, Path)
             ' A count of 0 covers both a missing key and an empty value, and either one rejects
             ' the file.
             If res = 0 Then
@@ -487,7 +487,7 @@ Public Class clsOptPrg
         If mLogoBestaetigen Then Value = "1" Else Value = "0"
         ' The current field is passed as the default, so a missing key keeps it. Any stored text
         ' other than "0" counts as true, including an empty entry.
-        res = GetPrivateProfileString(key, "LogoBestaetigen", Value, Buffer, 260, Path)
+        res = GetPrivateProfileString(key, "LogoBestaetigen", Value, Buffer, MAX_PATH, Path)
         Value = Left$(Buffer, CInt(res))
         If Value = "0" Then
             mLogoBestaetigen = False
@@ -497,7 +497,7 @@ Public Class clsOptPrg
 
         ' AnzMaxMess
         Value = mAnzMaxMess.ToString
-        res = GetPrivateProfileString(key, "AnzMaxMess", Value, Buffer, 260, Path)
+        res = GetPrivateProfileString(key, "AnzMaxMess", Value, Buffer, MAX_PATH, Path)
         ' An empty or non-numeric entry makes CInt throw. LoadOptUser has no handler of its own,
         ' so the exception reaches the Catch in LoadOptions and becomes a general error.
         mAnzMaxMess = CInt(Left$(Buffer, CInt(res)))
@@ -511,14 +511,14 @@ Public Class clsOptPrg
 
         ' Auswerter
         Value = mAuswerter
-        res = GetPrivateProfileString(key, "Auswerter", Value, Buffer, 260, Path)
+        res = GetPrivateProfileString(key, "Auswerter", Value, Buffer, MAX_PATH, Path)
         mAuswerter = Left$(Buffer, CInt(res))
 
         ' Zuletzt bearbeitete Dateien
         key = "RecentFiles"
         Value = ""
-        For CntFile = 1 To 4
-            res = GetPrivateProfileString(key, CntFile.ToString, Value, Buffer, 260, Path)
+        For CntFile = 1 To clsRecentFiles.MAXRECENTFILES
+            res = GetPrivateProfileString(key, CntFile.ToString, Value, Buffer, MAX_PATH, Path)
 
             ' Reading stops at the first missing or empty number, so a gap hides all later
             ' entries. New entries are appended to whatever the list already holds.
@@ -546,7 +546,7 @@ Public Class clsOptPrg
         Dim key As String
         Dim Value As String = ""
         Dim Version As String
-        Dim Buffer As String = New String(CChar(vbNullChar), 260)
+        Dim Buffer As String = New String(CChar(vbNullChar), MAX_PATH)
 
         Pfad = mFilename
         Try
@@ -561,7 +561,7 @@ Public Class clsOptPrg
             End If
             ' Check Version
             key = "LANRERIA"
-            res = GetPrivateProfileString(key, "Version", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "Version", Value, Buffer, MAX_PATH, Pfad)
             If res = 0 Then
                 Ret.AddString("Versionskennung nicht in Initialisierungsdatei gefunden")
                 Ret.AddString("Überprüfen Sie die Initialisierungsdatei " & Pfad)
@@ -579,50 +579,50 @@ Public Class clsOptPrg
             ' Lesen der LANRERIA-Ini-Datei
             ' Anzeigen der Testlinie
             Value = "0"
-            res = GetPrivateProfileString(key, "AddTestStrecke", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "AddTestStrecke", Value, Buffer, MAX_PATH, Pfad)
             Value = Left$(Buffer, CInt(res))
             If Value = "1" Then Me.mEichlinien.AddTestLinie()
 
             ' User
             Value = ""
-            res = GetPrivateProfileString(key, "User", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "User", Value, Buffer, MAX_PATH, Pfad)
             Value = Left$(Buffer, CInt(res))
 
             key = "LANRERIA"
 
             ' Messdaten
             Value = Me.mDirMess
-            res = GetPrivateProfileString(key, "DirMess", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "DirMess", Value, Buffer, MAX_PATH, Pfad)
             Me.mDirMess = Left$(Buffer, CInt(res))
 
             ' Sonstige Daten
             Value = Me.mAfgName
-            res = GetPrivateProfileString(key, "AfgName", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "AfgName", Value, Buffer, MAX_PATH, Pfad)
             Me.mAfgName = Left$(Buffer, CInt(res))
 
             Value = Me.mAfgVorname
-            res = GetPrivateProfileString(key, "AfgVorname", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "AfgVorname", Value, Buffer, MAX_PATH, Pfad)
             Me.mAfgVorname = Left$(Buffer, CInt(res))
 
             Value = Me.mAfgInstitution
-            res = GetPrivateProfileString(key, "AfgInstitution", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "AfgInstitution", Value, Buffer, MAX_PATH, Pfad)
             Me.mAfgInstitution = Left$(Buffer, CInt(res))
 
             Value = Me.mBeobachter
-            res = GetPrivateProfileString(key, "Beobachter", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "Beobachter", Value, Buffer, MAX_PATH, Pfad)
             Me.mBeobachter = Left$(Buffer, CInt(res))
 
             Value = Me.mPrintProfil
-            res = GetPrivateProfileString(key, "Druckprofil", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "Druckprofil", Value, Buffer, MAX_PATH, Pfad)
             Me.mPrintProfil = Left$(Buffer, CInt(res))
 
             Value = CStr(mProtmodus)
-            res = GetPrivateProfileString(key, "Protokoll", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "Protokoll", Value, Buffer, MAX_PATH, Pfad)
             ' Like AnzMaxMess, an empty or non-numeric Protokoll entry throws here.
             Me.mProtmodus = CLng(Left$(Buffer, CInt(res)))
 
             If mIsArchiv Then Value = "1" Else Value = "0"
-            res = GetPrivateProfileString(key, "Archivieren", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "Archivieren", Value, Buffer, MAX_PATH, Pfad)
             ' Unlike LogoBestaetigen, only an exact "1" counts as true here. An empty or other
             ' value turns archiving off.
             If Left$(Buffer, CInt(res)) = "1" Then
@@ -643,9 +643,9 @@ Public Class clsOptPrg
             mChanged = False
 
         Catch ex As Exception
-            ' -1 marks an unexpected exception, including a CInt or CLng failure on a malformed
+            ' ERRCOL_ERROR marks an unexpected exception, including a CInt or CLng failure on a malformed
             ' numeric entry in either file.
-            Ret.ErrCode = -1
+            Ret.ErrCode = clsErrCol.ERRCOL_ERROR
             Ret.AddString("Allgemeiner Fehler: " & Err.Description)
         End Try
 
@@ -1002,7 +1002,7 @@ NoFile:
         Dim key As String
         Dim Value As String = ""
         Dim Version As String
-        Dim Buffer As String = New String(CChar(vbNullChar), 260)
+        Dim Buffer As String = New String(CChar(vbNullChar), MAX_PATH)
 
         If Not File.Exists(Pfad) Then
             Ret.AddString("Initialisierungsdatei " & Pfad & " nicht gefunden")
@@ -1012,7 +1012,7 @@ NoFile:
             key = SEKT_ERICHBETREIBER
             ' The operator section has its own version key. If it is missing or too old, none of
             ' the operator fields below change and the field initializers remain.
-            res = GetPrivateProfileString(key, "Version", Value, Buffer, 260, Pfad)
+            res = GetPrivateProfileString(key, "Version", Value, Buffer, MAX_PATH, Pfad)
             If res = 0 Then
                 Ret.AddString("Versionskennung zu Betreiberinfos nicht in Datei gefunden")
                 Ret.AddString("Überprüfen Sie die Datei " & Pfad)
@@ -1026,57 +1026,57 @@ NoFile:
                     ' Each current value is passed as the fallback, so a missing key keeps the
                     ' initializer or a value loaded earlier.
                     Value = Me.mInstName
-                    res = GetPrivateProfileString(key, "InstName", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstName", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstName = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstFb
-                    res = GetPrivateProfileString(key, "InstFb", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstFb", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstFb = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstFb2
-                    res = GetPrivateProfileString(key, "InstFb2", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstFb2", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstFb2 = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstTel
-                    res = GetPrivateProfileString(key, "InstTel", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstTel", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstTel = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstFax
-                    res = GetPrivateProfileString(key, "InstFax", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstFax", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstFax = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstEMail
-                    res = GetPrivateProfileString(key, "InstEMail", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstEMail", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstEMail = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstLandKurz
-                    res = GetPrivateProfileString(key, "InstLandKurz", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstLandKurz", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstLandKurz = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstLandKenn
-                    res = GetPrivateProfileString(key, "InstLandKenn", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstLandKenn", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstLandKenn = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstStrasse
-                    res = GetPrivateProfileString(key, "InstStrasse", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstStrasse", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstStrasse = Left$(Buffer, CInt(res))
 
                     Value = Me.mInstOrt
-                    res = GetPrivateProfileString(key, "InstOrt", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "InstOrt", Value, Buffer, MAX_PATH, Pfad)
                     Me.mInstOrt = Left$(Buffer, CInt(res))
 
                     ' Only the file names are read here. The images themselves are loaded later by
                     ' LoadWappen from a directory.
                     Value = Me.mFileWappenDeck1
-                    res = GetPrivateProfileString(key, "FileWappenDeck1", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "FileWappenDeck1", Value, Buffer, MAX_PATH, Pfad)
                     Me.mFileWappenDeck1 = Left$(Buffer, CInt(res))
 
                     Value = Me.mFileWappenDeck2
-                    res = GetPrivateProfileString(key, "FileWappenDeck2", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "FileWappenDeck2", Value, Buffer, MAX_PATH, Pfad)
                     Me.mFileWappenDeck2 = Left$(Buffer, CInt(res))
 
                     Value = Me.mFileWappenZert
-                    res = GetPrivateProfileString(key, "FileWappenZert", Value, Buffer, 260, Pfad)
+                    res = GetPrivateProfileString(key, "FileWappenZert", Value, Buffer, MAX_PATH, Pfad)
                     Me.mFileWappenZert = Left$(Buffer, CInt(res))
                 End If
             End If

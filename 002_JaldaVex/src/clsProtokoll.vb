@@ -1621,7 +1621,7 @@ Public Class clsProtokoll
                 rK20 = rIt.K20
                 ' A line iteration with neither coefficient still under test ends the list and
                 ' prints the no-significant-coefficients message.
-                If (rK10.StatusN = 0) And (rK20.StatusN = 0) Then
+                If (rK10.StatusN = clsKalKonst.STAT_SIG_OHNE) And (rK20.StatusN = clsKalKonst.STAT_SIG_OHNE) Then
                     NoDiffKoeff = True
                     Exit For ' Es wurden keine signifikanten Koeffizienten ermittelt
                 End If
