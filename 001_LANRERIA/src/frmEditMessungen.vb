@@ -71,7 +71,7 @@ Public Class frmEditMessungen
 
 
 #Region "Allgemeine Methoden"
-    Private Sub frmEditStrecken_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmEditMessungen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' While mFirst is True the chkReduz and chkMetkor handlers do nothing, so filling the
         ' boxes from the project does not re-lock heights or columns half way through.
         mFirst = True
@@ -494,7 +494,7 @@ Public Class frmEditMessungen
                 If res = MsgBoxResult.Yes Then
                     If HeaderFromView() Then
                         Dim errCol As clsErrCol
-                        errCol = GetStreckenFromView3()
+                        errCol = GetStreckenFromView()
                         If Not errCol Is Nothing Then
                             If Not ShowErrCol3(errCol) Then
                                 e.Cancel = True
@@ -522,12 +522,10 @@ Public Class frmEditMessungen
         ' Reached only when the close is not cancelled. The close is marked done and the parent is
         ' told.
         mToClose = True
-        TellToParent(7)
+        TellToParent(clsLANRERIAEventArgs.ERICHEVENT_CLOSEPRJ_WITHOUTCHECK)
     End Sub
     Private Function IsTextOK() As Boolean
-        Dim ret_value As Boolean = True
-
-        Return ret_value
+        Return True
     End Function
 
 #End Region
@@ -535,13 +533,13 @@ Public Class frmEditMessungen
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         If HeaderFromView() Then
             Dim errCol As clsErrCol
-            errCol = GetStreckenFromView3()
+            errCol = GetStreckenFromView()
             If Not errCol Is Nothing Then
                 If Not ShowErrCol3(errCol) Then Exit Sub
             End If
             ' A new project is not checked or saved here; it is handed to the parent instead.
             If mPrj.IsNewProjekt Then
-                TellToParent(1)
+                TellToParent(clsLANRERIAEventArgs.ERICHEVENT_SAVEAS)
             Else
                 'Messdaten in Form Prüfen
                 errCol = mPrj.CheckData()
@@ -555,9 +553,9 @@ Public Class frmEditMessungen
         End If
 
     End Sub
-    Private Sub TellToParent(ByVal id As Long)
+    Private Sub TellToParent(ByVal id As Integer)
         Dim argProject_changed As New clsLANRERIAEventArgs
-        argProject_changed.Id = CInt(id)
+        argProject_changed.Id = id
         ' LANRERIAEvent must be set by the owner before the form is activated or closed, since it is
         ' invoked without a check.
         LANRERIAEvent.Invoke(Me, argProject_changed)
@@ -567,7 +565,7 @@ Public Class frmEditMessungen
         ' Makes this form's project the current one. ImportMessdaten imports into gOptPrg.AktPrj,
         ' so it depends on this having run.
         gOptPrg.AktPrj = mPrj
-        TellToParent(6)
+        TellToParent(clsLANRERIAEventArgs.ERICHEVENT_PRJCHANGED)
     End Sub
     Public Sub GetHeaderToObj()
         HeaderFromView()
@@ -597,29 +595,29 @@ Public Class frmEditMessungen
         readOnlyField = False
 
         If Not Schiene Then
-            rDTable.Columns.Add(CreateDCol2(SP_STAND, readOnlyField))
+            rDTable.Columns.Add(CreateDCol(SP_STAND, readOnlyField))
         End If
-        rDTable.Columns.Add(CreateDCol2(SP_ZIEL, readOnlyField))
-        rDTable.Columns.Add(CreateDCol2(SP_STRECKE1, readOnlyField))
-        rDTable.Columns.Add(CreateDCol2(SP_STRECKE2, readOnlyField))
-        rDTable.Columns.Add(CreateDCol2(SP_STRECKE3, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_ZIEL, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_STRECKE1, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_STRECKE2, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_STRECKE3, readOnlyField))
         ' Columns Mess 4 to Mess 6 exist only up to gOptPrg.AnzMaxMess. CreateDTableRow and
         ' CreateDGTS repeat the same nesting and must stay in step with it. Example: AnzMaxMess 5
         ' gives Mess 1 to Mess 5 and no Mess 6.
         If gOptPrg.AnzMaxMess >= 4 Then
-            rDTable.Columns.Add(CreateDCol2(SP_STRECKE4, readOnlyField))
+            rDTable.Columns.Add(CreateDCol(SP_STRECKE4, readOnlyField))
             If gOptPrg.AnzMaxMess >= 5 Then
-                rDTable.Columns.Add(CreateDCol2(SP_STRECKE5, readOnlyField))
+                rDTable.Columns.Add(CreateDCol(SP_STRECKE5, readOnlyField))
                 If gOptPrg.AnzMaxMess >= 6 Then
-                    rDTable.Columns.Add(CreateDCol2(SP_STRECKE6, readOnlyField))
+                    rDTable.Columns.Add(CreateDCol(SP_STRECKE6, readOnlyField))
                 End If
             End If
         End If
 
-        rDTable.Columns.Add(CreateDCol2(SP_TEMP1, readOnlyField))
-        rDTable.Columns.Add(CreateDCol2(SP_TEMP2, readOnlyField))
-        rDTable.Columns.Add(CreateDCol2(SP_DRUCK1, readOnlyField))
-        rDTable.Columns.Add(CreateDCol2(SP_DRUCK2, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_TEMP1, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_TEMP2, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_DRUCK1, readOnlyField))
+        rDTable.Columns.Add(CreateDCol(SP_DRUCK2, readOnlyField))
     End Sub
     Private Sub AddDTableRows(ByVal rDTable As DataTable)
         Dim X As Integer
@@ -663,7 +661,7 @@ Public Class frmEditMessungen
     End Sub
 
 
-    Private Function CreateDCol2(ByVal Cap As String, ByVal ROnly As Boolean) As DataColumn
+    Private Function CreateDCol(ByVal Cap As String, ByVal ROnly As Boolean) As DataColumn
         Dim col As DataColumn
         col = New DataColumn
         col.DataType = System.Type.GetType("System.String")
@@ -697,7 +695,7 @@ Public Class frmEditMessungen
         End If
         CheckStreckenFromView = errCol
     End Function
-    Private Function GetStreckenFromView3() As clsErrCol
+    Private Function GetStreckenFromView() As clsErrCol
         Dim strecke As clsLANRERIAStrecke
         Dim row As DataRow
 
@@ -709,21 +707,21 @@ Public Class frmEditMessungen
             strecke.ReadFromRow(row, gOptPrg.AnzMaxMess)
             mPrj.Strecken.Add(strecke)
         Next
-        GetStreckenFromView3 = Nothing
+        GetStreckenFromView = Nothing
     End Function
 
     Public Function GetDaten() As clsErrCol
         HeaderFromView()
-        GetDaten = GetStreckenFromView3()
+        GetDaten = GetStreckenFromView()
     End Function
 
     Private Sub Panel2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel2.Resize
-        DataGridMess.Top = 8
-        DataGridMess.Left = 8
-        ' The grid keeps an 8-pixel margin and leaves room for the button panel. Example: a 528 ×
-        ' 234 panel with a 73-high Panel3 gives a grid 512 wide and 145 high.
-        DataGridMess.Width = Panel2.ClientSize.Width - 16
-        DataGridMess.Height = Panel2.ClientSize.Height - 16 - Panel3.Height
+        DataGridMess.Top = RAND
+        DataGridMess.Left = RAND
+        ' The grid keeps a margin of RAND pixels and leaves room for the button panel. Example: a
+        ' 528 × 234 panel with a 73-high Panel3 gives a grid 512 wide and 145 high.
+        DataGridMess.Width = Panel2.ClientSize.Width - 2 * RAND
+        DataGridMess.Height = Panel2.ClientSize.Height - 2 * RAND - Panel3.Height
     End Sub
 
     Private Sub frmEditMessungen_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

@@ -1,4 +1,3 @@
-Imports JaldaVex.modJaldaVex
 
 
 Public Class frmEditOptPrg

@@ -67,7 +67,7 @@ Public Class frmLANRERIA
         End Set
     End Property
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmLANRERIA_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim err As New clsErrCol
 
         mProtStatus = 7
@@ -102,7 +102,7 @@ Public Class frmLANRERIA
         Prj = New clsLANRERIAProjekt
         Prj.OptPrg = gOptPrg
         ' The default file name counts on from AnzAdminProjekte, e.g. 2 gives "Verfahren3.ERI".
-        Prj.Filename = "Verfahren" & (gOptPrg.AnzAdminProjekte + 1).ToString & ".ERI"
+        Prj.Filename = "Verfahren" & (gOptPrg.AnzAdminProjekte + 1).ToString & SUFFIX_ERI
         Prj.Beobachter = gOptPrg.Beobachter
         Prj.AfgName = gOptPrg.AfgName
         Prj.Auswerter = gOptPrg.Auswerter
@@ -179,9 +179,9 @@ L0:
         If mErr.Count > 0 Then
             mErr.Name = "Fehler beim Öffnen des Projektes " & PrjNext.Name
             ShowErrCol(mErr)
-            ' ErrCode -1 on the collected errors selects the "Fehler" text; any other code selects
-            ' "Warnungen".
-            If mErr.ErrCode = -1 Then
+            ' ErrCode ERRCOL_ERROR on the collected errors selects the "Fehler" text; any other code
+            ' selects "Warnungen".
+            If mErr.ErrCode = clsErrCol.ERRCOL_ERROR Then
                 tmpStr = "Fehler"
             Else
                 tmpStr = "Warnungen"
@@ -343,7 +343,7 @@ L0:
         Dim frmM As Form = Nothing
 
         If rPrj IsNot Nothing Then
-            frmM = FindPrjWindow("Messdaten " & rPrj.Name)
+            frmM = FindPrjWindow(WINNAME_STRECKEN & " " & rPrj.Name)
         End If
         GetWindowByPrjRef = frmM
 
@@ -354,7 +354,7 @@ L0:
     ''' <param name="frm">MdiParent Window (EditMessungen)</param>
     ''' <returns>true, if all went well</returns>
     ''' <remarks></remarks>
-    Private Function GetDataFromFormAndCheck2(ByVal frm As Form) As Boolean
+    Private Function GetDataFromFormAndCheck(ByVal frm As Form) As Boolean
         Dim errCol As clsErrCol
         Dim FrmEditMess As frmEditMessungen
 
@@ -388,7 +388,7 @@ L0:
         frmM = GetWindowByPrjRef(rPrj)
         If frmM IsNot Nothing Then
             mAktFrmMess = frmM
-            If GetDataFromFormAndCheck2(frmM) Then
+            If GetDataFromFormAndCheck(frmM) Then
                 ' A project that has never been saved goes through the Save As dialog so it gets a
                 ' real file name.
                 If Not rPrj.IsNewProjekt Then
@@ -407,7 +407,7 @@ L0:
 
     Private Sub SavePrjAs_InklEditdaten()
         mAktFrmMess = GetWindowByPrjRef(gOptPrg.AktPrj)
-        If GetDataFromFormAndCheck2(mAktFrmMess) Then
+        If GetDataFromFormAndCheck(mAktFrmMess) Then
             SavePrjAs()
         End If
     End Sub
@@ -424,7 +424,7 @@ L0:
                 gOptPrg.AktPrj.SaveAs(FileDiaSave.FileName)
                 ' The recent-files list is updated only when a Messdaten window was found.
                 If mAktFrmMess IsNot Nothing Then
-                    mAktFrmMess.Text = "Messdaten " & gOptPrg.AktPrj.Name
+                    mAktFrmMess.Text = WINNAME_STRECKEN & " " & gOptPrg.AktPrj.Name
                     gOptPrg.RecentFiles.AddFile(gOptPrg.AktPrj.Filename)
                     gOptPrg.SaveOptions()
                     AktViewRecentFiles()
@@ -520,8 +520,7 @@ L0:
         Dim tmpForm As Form
         Dim frmM As frmEditMessungen
 
-        ' Window titles act as lookup keys. "Messdaten " & name must stay identical to the
-        ' literals in ClosePrjWindows and GetWindowByPrjRef.
+        ' Window titles act as lookup keys.
         tmpForm = FindMdiFrm(WINNAME_STRECKEN & " " & rPrj.Name)
         If tmpForm Is Nothing Then
             frmM = New frmEditMessungen
@@ -589,7 +588,7 @@ L0:
         Dim tmpFor As Form
 
         For Each tmpFor In Me.MdiChildren
-            If tmpFor.Text = "Messdaten " & PrjName Or tmpFor.Text = "Korrektionen " & PrjName Then
+            If tmpFor.Text = WINNAME_STRECKEN & " " & PrjName Or tmpFor.Text = "Korrektionen " & PrjName Then
                 tmpFor.Close()
             End If
         Next
@@ -639,7 +638,7 @@ L0:
         On Error GoTo L0
         ' Explorer opens the PDF with its associated viewer. Wait is False, so the program does
         ' not block.
-        Dim retVal As Long = Shell("explorer """ & LanreriaHelpFile & """", AppWinStyle.NormalFocus, False, -1)
+        Shell("explorer """ & LanreriaHelpFile & """", AppWinStyle.NormalFocus, False, -1)
         Exit Sub
 L0:
         MsgBox("Datei " & LanreriaHelpFile & " konnte nicht geladen werden")
@@ -677,17 +676,16 @@ L0:
     End Sub
 
     Public Sub OnLANRERIAEvent(ByVal sender As Object, ByVal e As clsLANRERIAEventArgs)
-        ' The child windows raise event ids: 1 saves as, 2 reopens gOptPrg.FileAktPrj, 6 shows
-        ' the changed active project, and 7 closes the active project.
+        ' The child windows raise these event ids; OPENPRJ reopens gOptPrg.FileAktPrj.
         Select Case e.Id
-            Case 1
+            Case clsLANRERIAEventArgs.ERICHEVENT_SAVEAS
                 SavePrjAs_InklEditdaten()
-            Case 2
+            Case clsLANRERIAEventArgs.ERICHEVENT_OPENPRJ
                 PrjOpen(gOptPrg.FileAktPrj)
-            Case 6
+            Case clsLANRERIAEventArgs.ERICHEVENT_PRJCHANGED
                 PrgAktView()
 
-            Case 7
+            Case clsLANRERIAEventArgs.ERICHEVENT_CLOSEPRJ_WITHOUTCHECK
                 PrjClose()
         End Select
     End Sub
@@ -816,7 +814,7 @@ L0:
         Dim str As String
 
         ' The edits of the Messdaten window go into the project first, as for Speichern.
-        If Not GetDataFromFormAndCheck2(GetWindowByPrjRef(gOptPrg.AktPrj)) Then Exit Sub
+        If Not GetDataFromFormAndCheck(GetWindowByPrjRef(gOptPrg.AktPrj)) Then Exit Sub
         errCol = gOptPrg.AktPrj.StarteAuswertung(gOptPrg.Nant)
         If errCol IsNot Nothing Then
             errCol.Name = "Meldungen der Auswertung des Verfahrens " & gOptPrg.AktPrj.Name

@@ -34,7 +34,7 @@ Public Class frmShowFile
             Dim Zeile As String = LineInput(DateiNummer)
             RTBox.Text &= Zeile & vbNewLine
         End While
-        FileClose((DateiNummer))
+        FileClose(DateiNummer)
 
     End Sub
 

@@ -28,7 +28,7 @@ Module modLANRERIA
     Public Sub Main()
         Dim sCurDir As String
         Dim sCmdLine As String
-        Dim fhpt2 As String
+        Dim sCmdLine2 As String
         Dim sLogo As String = ""
         Dim RetColErr As clsErrCol
         Dim frmLANRERIA As frmLANRERIA
@@ -81,7 +81,7 @@ Module modLANRERIA
                 If sCmdArgs.Length > 1 Then
                     sCmdLine = sCmdArgs(1)
                     If sCmdArgs.Length > 2 Then
-                        fhpt2 = sCmdArgs(2)
+                        sCmdLine2 = sCmdArgs(2)
                     End If
                 End If
                 frmLANRERIA = New frmLANRERIA
