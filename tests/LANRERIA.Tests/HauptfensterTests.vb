@@ -1,8 +1,8 @@
 ''' <summary>
-''' The main window's jobs through the classes it joins: new project, open, import, checks,
+''' The main window's work through the classes it joins: new project, open, import, checks,
 ''' recent files, closing, the Messdaten window, choosing the active project.
 ''' </summary>
-Public Class JobTests
+Public Class HauptfensterTests
     <Fact>
     Public Sub NewProjectsAreNumberedAndTakeTheHeaderOfTheActiveOne()
         Dim opt = Optionen()
