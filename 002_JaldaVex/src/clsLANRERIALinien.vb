@@ -111,9 +111,9 @@ Public Class clsLANRERIALinien
                                 End If
                                 myLinie.Name = Left(myBuf, myErg)
 
-                                ' The literal 50 has to match MINKEYSCHIENE. Heights are read only
-                                ' for baselines; rails get zero heights further down.
-                                If myLinie.Key < 50 Then
+                                ' Heights are read only for baselines; rails get zero heights
+                                ' further down.
+                                If myLinie.Key < clsLANRERIALinie.MINKEYSCHIENE Then
                                     mystr1 = ""
                                     StrIniKey = "Hoehen"
                                     myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)
@@ -170,7 +170,7 @@ Public Class clsLANRERIALinien
 
                                 ' Must run after all distance lines are appended, since the mark
                                 ' spacing and the number of zero heights depend on the full list.
-                                If myLinie.Key >= 50 Then  ' Schiene: Abstand der Marken aus Punkten berechnen
+                                If myLinie.Key >= clsLANRERIALinie.MINKEYSCHIENE Then  ' Schiene: Abstand der Marken aus Punkten berechnen
                                     mystr1 = ""
                                     StrIniKey = "KoeffAusdehnung"
                                     myErg = GetPrivateProfileString(StrIniSektion, StrIniKey, mystr1, myBuf, MAX_PATH, Pfad)

@@ -199,8 +199,9 @@ Public Class clsLANRERIAProjekt
     End Property
     Public ReadOnly Property IsSchiene() As Boolean
         Get
-            ' Keys from 50 up are rails. Below 50 the getter falls through and returns False.
-            If mKeyEichlinie >= 50 Then Return True
+            ' Keys from MINKEYSCHIENE up are rails. Below it the getter falls through and returns
+            ' False.
+            If mKeyEichlinie >= clsLANRERIALinie.MINKEYSCHIENE Then Return True
         End Get
     End Property
     Public Property ErrCode() As Integer
@@ -1639,7 +1640,7 @@ exitproc:
                     End If
 
                     'Dreifußhöhen im Trassenfeld müssen gesetzt werden.
-                    If mKeyEichlinie < 50 Then
+                    If mKeyEichlinie < clsLANRERIALinie.MINKEYSCHIENE Then
                         For i = 0 To mMessung.Count - 1
                             TabMessung = CType(mMessung.Item(i), clsLANRERIAStrecke)
 
