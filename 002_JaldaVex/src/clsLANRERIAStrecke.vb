@@ -556,21 +556,21 @@ Public Class clsLANRERIAStrecke
         Get
             Dim dAnz As Integer
             Dim dMitt As Double
-            Dim dDRuck As Double
+            Dim dDruck As Double
 
             ' Druckmesswerte aufsummieren
             If mDruckA <> "" Then
-                dDRuck += PToK(PToK(mDruckA))
+                dDruck += PToK(mDruckA)
                 dAnz += 1
             End If
             If mDruckE <> "" Then
-                dDRuck += PToK(mDruckE)
+                dDruck += PToK(mDruckE)
                 dAnz += 1
             End If
 
             ' Mittelwert bilden
             If dAnz > 0 Then
-                dMitt = dDRuck / dAnz
+                dMitt = dDruck / dAnz
             Else
                 dMitt = 0
             End If
@@ -588,23 +588,23 @@ Public Class clsLANRERIAStrecke
         Get
             Dim dAnz As Integer
             Dim dMitt As Double
-            Dim dDRuck As Double
+            Dim dDruck As Double
             Dim sRes As String
 
             ' Druckmesswerte aufsummieren
 
             If mDruckA <> "" Then
-                dDRuck += PToK(PToK(mDruckA))
+                dDruck += PToK(mDruckA)
                 dAnz += 1
             End If
             If mDruckE <> "" Then
-                dDRuck += PToK(mDruckE)
+                dDruck += PToK(mDruckE)
                 dAnz += 1
             End If
 
             ' Mittelwert bilden
             If dAnz > 0 Then
-                dMitt = dDRuck / dAnz
+                dMitt = dDruck / dAnz
                 sRes = Format2(dMitt, "###0.0")
             Else
                 sRes = "      "

@@ -87,10 +87,10 @@ Public Class clsLANRERIAStrecken
     ''' </summary>
     Public Sub AktHorz()
         Dim ctr As Integer
-        Dim eStr3 As clsLANRERIAStrecke
+        Dim strecke As clsLANRERIAStrecke
         For ctr = 0 To Me.Count - 1
-            eStr3 = Me.Item(ctr)
-            eStr3.StreckeHorz = eStr3.StreckeKorr1
+            strecke = Me.Item(ctr)
+            strecke.StreckeHorz = strecke.StreckeKorr1
         Next ctr
     End Sub
 
@@ -654,31 +654,31 @@ Public Class clsLANRERIAStrecken
     Public Function ImportBeob(ByVal FileBeob As String) As clsErrCol
         Dim colErr As New clsErrCol
         Dim lineCtr As Integer
-        Dim htmlFileNr As Integer
+        Dim FileNr As Integer
         Dim LineRead As String
         Dim ColErrStrecke As clsErrCol
-        Dim htmlStrPrev As String
+        Dim strArt As String
 
         If Not File.Exists(FileBeob) Then
             colErr.AddString("Datei nicht gefunden")
         Else
-            htmlFileNr = FreeFile()
+            FileNr = FreeFile()
 
-            FileOpen(htmlFileNr, FileBeob, OpenMode.Input, OpenAccess.Read)
+            FileOpen(FileNr, FileBeob, OpenMode.Input, OpenAccess.Read)
             lineCtr = 0
-            While EOF(htmlFileNr) = False
+            While EOF(FileNr) = False
                 ' lineCtr counts every line read, so messages name the 1-based line in the file.
                 lineCtr = lineCtr + 1
-                LineRead = LineInput(htmlFileNr)
+                LineRead = LineInput(FileNr)
                 ColErrStrecke = AddBeob(LineRead)
                 If Not ColErrStrecke Is Nothing Then
                     If ColErrStrecke.ErrCode = clsErrCol.ERRCOL_ERROR Then
-                        htmlStrPrev = "Fehler"
+                        strArt = "Fehler"
                     Else
-                        htmlStrPrev = "Warnung"
+                        strArt = "Warnung"
                     End If
 
-                    ColErrStrecke.Name = htmlStrPrev & " in Zeile " & CStr(lineCtr)
+                    ColErrStrecke.Name = strArt & " in Zeile " & CStr(lineCtr)
                     colErr.Add(ColErrStrecke)
                 End If
             End While
@@ -691,14 +691,14 @@ Public Class clsLANRERIAStrecken
             End If
         End If
 
-        FileClose(htmlFileNr)
+        FileClose(FileNr)
         If colErr.Count > 0 Then
             If colErr.ErrCode = clsErrCol.ERRCOL_ERROR Then
-                htmlStrPrev = "Fehler"
+                strArt = "Fehler"
             Else
-                htmlStrPrev = "Warnung"
+                strArt = "Warnung"
             End If
-            colErr.Name = htmlStrPrev & " beim Lesen der Importdatei " & FileBeob
+            colErr.Name = strArt & " beim Lesen der Importdatei " & FileBeob
         Else
             colErr = Nothing
         End If
