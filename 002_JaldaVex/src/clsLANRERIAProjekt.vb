@@ -1572,7 +1572,7 @@ exitproc:
                     TabMessung = CType(mMessung.Item(0), clsLANRERIAStrecke)
                     If TabMessung.TempA = "" Then
                         'errcode auch auf strecke anwenden
-                        TabMessung.ErrCode = TabMessung.ErrCode Or 2048
+                        TabMessung.ErrCode = TabMessung.ErrCode Or clsLANRERIAStrecke.ERR_TEMP1
                         mErrCode = mErrCode Or ERR_MESSUNG
                         CheckData.AddString("Temperaturangabe fehlt für mindestens den ersten Standpunkt")
                     End If
@@ -1592,7 +1592,7 @@ exitproc:
                     TabMessung = CType(mMessung.Item(0), clsLANRERIAStrecke)
                     If TabMessung.DruckA = "" Then
                         'errcode auch auf strecke anwenden
-                        TabMessung.ErrCode = TabMessung.ErrCode Or 8192
+                        TabMessung.ErrCode = TabMessung.ErrCode Or clsLANRERIAStrecke.ERR_DRUCK1
                         mErrCode = mErrCode Or ERR_MESSUNG
                         CheckData.AddString("Luftdruckangabe fehlt für mindestens den ersten Standpunkt")
                     End If
@@ -1808,7 +1808,7 @@ exitproc:
         AttachSollStrecken = New clsErrCol
         Dim iStart As Integer
         Dim dblSollAkt, dblSollKand As Double
-        Dim TabMessung, msg As clsLANRERIAStrecke
+        Dim TabMessung, TabMessungPrev As clsLANRERIAStrecke
 
         ' On the rail the measurements are read as a running series. The first measurement's
         ' target number gives the starting nominal. Each following mean must be larger than the
@@ -1817,20 +1817,20 @@ exitproc:
         If rEichLinie.IsSchiene Then
 
             'Messungen analog zu AEDSCHNI als laufende Messungen interpretieren ...
-            msg = CType(mMessung(0), clsLANRERIAStrecke)
+            TabMessungPrev = CType(mMessung(0), clsLANRERIAStrecke)
             ' IntZiel is counted from 1, while rEichLinie.Strecken is indexed from 0.
-            iStart = msg.IntZiel - 1
-            msg.Sollstrecke = PToK(CStr(rEichLinie.Strecken(iStart)))
+            iStart = TabMessungPrev.IntZiel - 1
+            TabMessungPrev.Sollstrecke = PToK(CStr(rEichLinie.Strecken(iStart)))
             'erst mal k =i, da gar keine Sollstrecke ermittelbar, richtiger startwert
             k = iStart
-            dblSollAkt = msg.Sollstrecke
+            dblSollAkt = TabMessungPrev.Sollstrecke
 
             For i = 1 To mMessung.Count - 1
 
                 TabMessung = CType(mMessung(i), clsLANRERIAStrecke)
                 dZI = dZMin
 
-                dzJ = TabMessung.MessMittel - msg.MessMittel
+                dzJ = TabMessung.MessMittel - TabMessungPrev.MessMittel
                 If dzJ <= 0 Then
                     AttachSollStrecken.AddString("Aktueller Messwert " & TabMessung.MessMittel.ToString & " kleiner oder gleich dem vorangegangenen Messwert")
                     GoTo leaveproc
@@ -1867,8 +1867,8 @@ exitproc:
                 TabMessung.Stand = "0"
                 TabMessung.Ziel = (k + 1).ToString
 
-                msg = TabMessung
-                dblSollAkt = msg.Sollstrecke
+                TabMessungPrev = TabMessung
+                dblSollAkt = TabMessungPrev.Sollstrecke
             Next i
 
             'Nullpunkt der neuen Tabelle auflegen:
